@@ -34,7 +34,7 @@ Imports System.Drawing.Drawing2D
     ''' An item shows in the cell given by its CellIndex. When two items share a cell, the first one
     ''' in the list is drawn and hit-tested.
     ''' </summary>
-    Public Items As New List(Of Global.Rentelin.Shared.Dialogs.ButtonGroupItem)
+    Public Items As New List(Of ButtonGroupItem)
 
     Private _NumCellX As Int32 = 0
     Public ReadOnly Property NumCellX() As Int32
@@ -185,14 +185,14 @@ Imports System.Drawing.Drawing2D
 
         ' A selected button gets the inner shadow instead of the rounded gradient fill.
         If btn.Selected Then
-            DrawInnerDropShadow(SystemColors.ControlDarkDark, 15, rect, g)
+            Globals.GDIHelper.GDITools.DrawInnerDropShadow(SystemColors.ControlDarkDark, 15, rect, g)
         Else
             Dim path As GraphicsPath = Me.RoundedRectangle(rect, 8)
             g.FillPath(br, path)
         End If
 
         If btn.Checked Then
-            DrawInnerDropShadow(SystemColors.ButtonHighlight, 15, rect, g)
+            Globals.GDIHelper.GDITools.DrawInnerDropShadow(SystemColors.ButtonHighlight, 15, rect, g)
         End If
 
 
@@ -268,50 +268,6 @@ Imports System.Drawing.Drawing2D
         g.DrawString((CellIndex + 1).ToString, Me.Font, SystemBrushes.ControlLightLight, pxX + 2, pxY + 2)
     End Sub
 
-    ''' <summary>
-    ''' The shadow is clamped to half the width and height, so frac stays at or below 0.5 and the
-    ''' blend positions stay ascending. Example: 64 px and 15 give frac ≈ 0.234, so positions are 0,
-    ''' 0.234, 0.766, 1.
-    ''' </summary>
-    Private Sub DrawInnerDropShadow(ByVal ShadowColor As Color, ByVal ShadowSize As Int32, ByVal MainRect As Rectangle, ByVal g As Graphics, Optional ByVal _Path As GraphicsPath = Nothing)
-        ' Does the width and/or length of the rectangle
-        ' have room for a drop shadow of this size?
-        ShadowSize = CInt(Math.Min(ShadowSize, MainRect.Height / 2))
-        ShadowSize = CInt(Math.Min(ShadowSize, MainRect.Width / 2))
-
-        Dim ClipPath As GraphicsPath = Nothing
-        If _Path IsNot Nothing Then
-            ClipPath = _Path
-        Else
-            ClipPath = New GraphicsPath
-            ClipPath.AddRectangle(MainRect)
-        End If
-
-        ' For the left and right sides draw a linear gradient from
-        ' shadow color to transparent.
-        Dim linear_brush As New LinearGradientBrush(MainRect, ShadowColor, Color.Transparent, 0)
-
-        ' Colors and Positions must have the same length, four each here. The horizontal and
-        ' vertical passes overlap at the corners.
-        Dim color_blend As New ColorBlend(3)
-        color_blend.Colors = New Color() {ShadowColor, Color.Transparent, _
-            Color.Transparent, ShadowColor}
-        Dim frac As Single = CSng(ShadowSize / MainRect.Width)
-        color_blend.Positions = New Single() {0.0F, frac, 1.0F - frac, 1.0F}
-        linear_brush.InterpolationColors = color_blend
-        g.FillPath(linear_brush, ClipPath)
-
-        ' For the top and bottom sides draw a linear gradient from
-        ' shadow color to transparent.
-        linear_brush = New LinearGradientBrush(MainRect, ShadowColor, Color.Transparent, 90)
-        color_blend = New ColorBlend(3)
-        color_blend.Colors = New Color() {ShadowColor, Color.Transparent, _
-            Color.Transparent, ShadowColor}
-        frac = CSng(ShadowSize / MainRect.Height)
-        color_blend.Positions = New Single() {0.0F, frac, 1.0F - frac, 1.0F}
-        linear_brush.InterpolationColors = color_blend
-        g.FillPath(linear_brush, ClipPath)
-    End Sub
 
 #End Region
 

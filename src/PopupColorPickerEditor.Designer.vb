@@ -24,9 +24,9 @@ Partial Class PopupColorPickerEditor
     Private Sub InitializeComponent()
         Me.Picker = New GarnoTo.PopupColorPicker()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.edBlue = New Globals.InputLabel()
-        Me.edGreen = New Globals.InputLabel()
-        Me.edRed = New Globals.InputLabel()
+        Me.edBlue = New InputLabel()
+        Me.edGreen = New InputLabel()
+        Me.edRed = New InputLabel()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -177,8 +177,8 @@ Partial Class PopupColorPickerEditor
 
     Friend WithEvents Picker As GarnoTo.PopupColorPicker
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents edBlue As Globals.InputLabel
-    Friend WithEvents edGreen As Globals.InputLabel
-    Friend WithEvents edRed As Globals.InputLabel
+    Friend WithEvents edBlue As InputLabel
+    Friend WithEvents edGreen As InputLabel
+    Friend WithEvents edRed As InputLabel
 
 End Class

@@ -1,0 +1,44 @@
+Imports System.Reflection
+
+''' <summary>
+''' Drives a control as a user would, through its protected On... methods.
+''' </summary>
+Module Input
+    Sub Fire(ctl As Control, method As String, e As EventArgs)
+        ctl.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e})
+    End Sub
+
+    Function Mouse(x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left, Optional clicks As Integer = 1, Optional delta As Integer = 0) As MouseEventArgs
+        Return New MouseEventArgs(button, clicks, x, y, delta)
+    End Function
+
+    Sub Down(ctl As Control, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        Fire(ctl, "OnMouseDown", Mouse(x, y, button))
+    End Sub
+    Sub Move(ctl As Control, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        Fire(ctl, "OnMouseMove", Mouse(x, y, button))
+    End Sub
+    Sub Up(ctl As Control, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        Fire(ctl, "OnMouseUp", Mouse(x, y, button))
+    End Sub
+    Sub Click(ctl As Control, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        Down(ctl, x, y, button)
+        Up(ctl, x, y, button)
+        Fire(ctl, "OnClick", Mouse(x, y, button))
+        Fire(ctl, "OnMouseClick", Mouse(x, y, button))
+    End Sub
+
+    ''' <summary>
+    ''' Paints the control into a bitmap of its size.
+    ''' </summary>
+    Function Paint(ctl As Control) As Bitmap
+        Dim bmp As New Bitmap(ctl.Width, ctl.Height)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.Magenta)
+            Dim e As New PaintEventArgs(g, ctl.ClientRectangle)
+            Fire(ctl, "OnPaintBackground", e)
+            Fire(ctl, "OnPaint", e)
+        End Using
+        Return bmp
+    End Function
+End Module
