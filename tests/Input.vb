@@ -42,3 +42,26 @@ Module Input
         Return bmp
     End Function
 End Module
+
+Module Lookup
+    ''' <summary>
+    ''' A designer-made child control, by its Name.
+    ''' </summary>
+    Function Child(Of T As Control)(ctl As Control, name As String) As T
+        Return CType(ctl.Controls.Find(name, True)(0), T)
+    End Function
+
+    Function Darkness(c As Color) As Integer
+        Return 765 - c.R - c.G - c.B
+    End Function
+End Module
+
+''' <summary>
+''' A bound object for the controls that read and write a property by name.
+''' </summary>
+Public Class Fixture
+    Public Property Level As Single
+    Sub New(v As Single)
+        Level = v
+    End Sub
+End Class
