@@ -1,5 +1,7 @@
 Imports System.Reflection
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Drives a control as a user would, through its protected On... methods.
 ''' </summary>
