@@ -39,6 +39,9 @@ Public Class ShowPosition
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
 
         MyBase.OnPaint(e)
+        DrawTimecode(e.Graphics, New Point(0, 6))
+        DrawAudioLevel(e.Graphics, New PointF(156, 9), AudioLevel_Left)
+        DrawAudioLevel(e.Graphics, New PointF(168, 9), AudioLevel_Right)
 
     End Sub
 
