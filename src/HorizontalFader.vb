@@ -159,6 +159,7 @@ Imports System.Drawing.Drawing2D
     End Sub
 
     Private Sub PaintCustomKnob(ByVal g As Graphics)
+        g.FillRectangle(New SolidBrush(If(memMouseOver, _RulerColorMouseOver, _RulerColor)), GetKnobRectangle())
     End Sub
 
     ''' <summary>

@@ -51,6 +51,11 @@ Public Class RotatingValueController
         If _Value < 0 Then _Value = 0
 
         RaiseEvent ChangeValue(Me, New EventArgs)
+        If e.Delta > 0 Then
+            RaiseEvent ChangeValueUp(Me, New EventArgs)
+        Else
+            RaiseEvent ChangeValueDown(Me, New EventArgs)
+        End If
 
     End Sub
 
