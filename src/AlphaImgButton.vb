@@ -82,7 +82,7 @@ Public Class AlphaImgButton
             ' drops out, while green gives 1.5·G − 0.5.
             Dim matrix As New ColorMatrix(New Single()() {
             New Single() {0.5 + ColorScale_R, 0, 0, 0, 0},
-            New Single() {0, 0.5 + ColorScale_G, 1, 0, 0},
+            New Single() {0, 0.5 + ColorScale_G, 0, 0, 0},
             New Single() {0, 0, 0.5 + ColorScale_B, 0, 0},
             New Single() {0, 0, 0, 1, 0},
             New Single() {-0.5, -0.5, -0.5, 0, 1}})
