@@ -166,11 +166,7 @@ Public Class ProgressFaderDoubleFeatureTests
         AddHandler f.Scroll, Sub(s, v) got = v
         Paint(f)
         Down(f, 100, 15)
-        Dim until = DateTime.Now.AddSeconds(2)
-        While got Is Nothing AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        End While
+        PumpUntil(Function() got IsNot Nothing)
         Up(f, 100, 15)
         form.Close()
         Assert.Same(f.Values(), got)

@@ -153,11 +153,7 @@ Public Class NumColorSliderTests
         form.Controls.Add(n)
         form.Show()
         Down(slider, slider.Width \ 2, 3)
-        Dim until = DateTime.Now.AddSeconds(2)
-        While reported.Count < 2 AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        End While
+        PumpUntil(Function() reported.Count >= 2)
         Up(slider, slider.Width \ 2, 3)
         form.Close()
         Assert.Equal(CInt(slider.Value), CInt(box.Value))

@@ -31,6 +31,17 @@ Module Input
     End Sub
 
     ''' <summary>
+    ''' Runs the message loop, for the controls' timers, until done or two seconds have passed.
+    ''' </summary>
+    Sub PumpUntil(done As Func(Of Boolean))
+        Dim until = DateTime.Now.AddSeconds(2)
+        While Not done() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        End While
+    End Sub
+
+    ''' <summary>
     ''' Paints the control into a bitmap of its size.
     ''' </summary>
     Function Paint(ctl As Control) As Bitmap

@@ -167,11 +167,7 @@ Public Class ColorSliderTests
         Assert.Equal(100, CInt(s.Value))
         Move(s, 400, 5)
         Assert.Equal(255, CInt(s.Value))
-        Dim until = DateTime.Now.AddSeconds(2)
-        While ticks.Count = 0 AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        End While
+        PumpUntil(Function() ticks.Count > 0)
         Up(s, 400, 5)
         form.Close()
         Assert.Equal(255, CInt(ticks.Last()))
