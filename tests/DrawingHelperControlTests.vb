@@ -159,9 +159,7 @@ Public Class ProgressFaderDoubleFeatureTests
     <Fact>
     Sub ScrollCarriesTheValuesWhileHeld()
         Dim f As New ProgressFaderDoubleFeature With {.Size = New Size(220, 30)}
-        Dim form As New Form
-        form.Controls.Add(f)
-        form.Show()
+        Dim form = ShownIn(f)
         Dim got As List(Of ProgressFaderDoubleFeature.ProgressFaderValueItem) = Nothing
         AddHandler f.Scroll, Sub(s, v) got = v
         Paint(f)

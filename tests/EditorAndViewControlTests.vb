@@ -149,9 +149,7 @@ Public Class NumColorSliderTests
         Assert.Equal(77, CInt(slider.Value))
         Assert.Equal(77, CInt(n.Value))
 
-        Dim form As New Form
-        form.Controls.Add(n)
-        form.Show()
+        Dim form = ShownIn(n)
         Down(slider, slider.Width \ 2, 3)
         PumpUntil(Function() reported.Count >= 2)
         Up(slider, slider.Width \ 2, 3)

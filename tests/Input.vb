@@ -31,6 +31,16 @@ Module Input
     End Sub
 
     ''' <summary>
+    ''' Shows the control on a form, for what needs a shown window: timers, Visible, the cursor.
+    ''' </summary>
+    Function ShownIn(ctl As Control) As Form
+        Dim form As New Form
+        form.Controls.Add(ctl)
+        form.Show()
+        Return form
+    End Function
+
+    ''' <summary>
     ''' Runs the message loop, for the controls' timers, until done or two seconds have passed.
     ''' </summary>
     Sub PumpUntil(done As Func(Of Boolean))

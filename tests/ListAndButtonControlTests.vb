@@ -156,9 +156,7 @@ Public Class ColorSliderTests
     <Fact>
     Sub PressAndDragSetTheValueInEitherOrientation()
         Dim s As New ColorSlider With {.Size = New Size(255, 20)}
-        Dim form As New Form
-        form.Controls.Add(s)
-        form.Show()
+        Dim form = ShownIn(s)
         Dim ticks As New List(Of Byte)
         Dim done = 0
         AddHandler s.OnValueChanged, Sub(v) ticks.Add(v)
@@ -261,9 +259,7 @@ Public Class GroupedListBoxTests
     <Fact>
     Sub RowsScrollWhenTheyOverflow()
         Dim l = ListBox(10)
-        Dim form As New Form
-        form.Controls.Add(l)
-        form.Show()
+        Dim form = ShownIn(l)
         Dim h = l.Font.Height + l.SubTextFont.Height + 15
         Dim clicked As New List(Of Integer)
         AddHandler l.OnItemClicked, Sub(s, i) clicked.Add(i)

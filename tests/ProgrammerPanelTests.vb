@@ -71,9 +71,7 @@ Public Class ProgrammerBaseControlTests
     <Fact>
     Sub ParameterIdsFillTheSelectorAndReportClicks()
         Dim p = Panel(450)
-        Dim form As New Form
-        form.Controls.Add(p)
-        form.Show()
+        Dim form = ShownIn(p)
         Dim selector = Child(Of SNButtonGroup)(p, "bgParID")
         p.Count_ParameterID = 4
         Assert.Equal({"All", "1", "2", "3", "4"}, selector.Items.Select(Function(i) i.Text))

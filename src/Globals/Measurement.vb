@@ -60,9 +60,13 @@ Namespace Global.Globals
         ''' A value in centimetres in the given unit; a unit it does not know leaves it as it is.
         ''' </summary>
         Public Shared Function SystemValue_To_UserOutput(value As Single, unit As String) As Single
+            Return CSng(value / CentimetresPer(unit))
+        End Function
+
+        Private Shared Function CentimetresPer(unit As String) As Double
             Dim f As Double
-            If unit IsNot Nothing AndAlso CentimetresPerUnit.TryGetValue(unit.Trim(), f) Then Return CSng(value / f)
-            Return value
+            If unit IsNot Nothing AndAlso CentimetresPerUnit.TryGetValue(unit.Trim(), f) Then Return f
+            Return 1
         End Function
 
         ''' <summary>
@@ -74,9 +78,7 @@ Namespace Global.Globals
             Dim v As Double
             If Not m.Success OrElse Not Double.TryParse(m.Groups(1).Value, NumberStyles.Float, CultureInfo.CurrentCulture, v) Then Return 0
             If m.Groups(2).Value <> "" Then unit = m.Groups(2).Value
-            Dim f As Double
-            If unit IsNot Nothing AndAlso CentimetresPerUnit.TryGetValue(unit.Trim(), f) Then Return CSng(v * f)
-            Return CSng(v)
+            Return CSng(v * CentimetresPer(unit))
         End Function
 
     End Class
