@@ -3,7 +3,8 @@ Public Class NumColorSlider
 #Region "Events"
 
     ''' <summary>
-    ''' Raised only from numValue_ValueChanged, after the stored value is updated.
+    ''' Raised only from numValue_ValueChanged, after the stored value is updated, and not when
+    ''' Value is set from code.
     ''' </summary>
     Public Event OnValueChanged(ByVal Sender As Object, ByVal NewValue As Byte)
 
@@ -26,11 +27,15 @@ Public Class NumColorSlider
         SliderChange = False
     End Sub
 
+    Private Sub ColorSlider1_OnValueHasChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ColorSlider1.OnValueHasChanged
+        ColorSlider1_OnValueChanged(ColorSlider1.Value)
+    End Sub
+
     Private Sub numValue_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles numValue.ValueChanged
         ' The box only allows 0 to 255, so CByte cannot overflow here.
         ColorSlider1.Value = CByte(numValue.Value)
         _Value = CByte(numValue.Value)
-        RaiseEvent OnValueChanged(Me, _Value)
+        If Not DontChange Then RaiseEvent OnValueChanged(Me, _Value)
     End Sub
 
     Public Property Value() As Byte
@@ -42,6 +47,9 @@ Public Class NumColorSlider
                 _Value = Value
                 SliderChange = True
                 ColorSlider1.Value = Value
+                DontChange = True
+                numValue.Value = Value
+                DontChange = False
                 SliderChange = False
             End If
         End Set

@@ -446,7 +446,7 @@ Imports System.Drawing.Drawing2D
             ElseIf e.Button = System.Windows.Forms.MouseButtons.Right Then
                 Dim DeltaX As Integer = e.X - LastX
                 ' With the default 0..1 range, a 35 px move on a 349 px control adds about 0.1.
-                Dim VR As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue) + _MinValue
+                Dim VR As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue)
                 ' LastX moves on each event, so every delta is measured from the previous mouse
                 ' position rather than from the press.
                 LastX = e.X
@@ -464,7 +464,7 @@ Imports System.Drawing.Drawing2D
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 Dim DeltaX As Integer = e.X - LastX
 
-                Dim VR As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue) + _MinValue
+                Dim VR As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue)
                 LastX = e.X
                 Value += VR
                 Value = Math.Max(Value, MinValue)

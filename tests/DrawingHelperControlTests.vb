@@ -131,6 +131,17 @@ Public Class ProgressFaderTests
         f.Mode = FaderMode.KnopFader
         Paint(f)
     End Sub
+
+    <Fact>
+    Sub RelativeDragStepIsTheMovementsShareOfARangeNotStartingAtZero()
+        Dim f As New ProgressFader With {.Size = New Size(400, 20), .MinValue = 10, .MaxValue = 20, .Value = 15}
+        Dim deltas As New List(Of Single)
+        AddHandler f.OnDeltaChange, Sub(s, d) deltas.Add(d)
+        Down(f, 100, 10, MouseButtons.Right)
+        Move(f, 140, 10, MouseButtons.Right)
+        Assert.Equal(16.0F, f.Value, 3)
+        Assert.Equal(1.0F, deltas.Single(), 3)
+    End Sub
 End Class
 
 Public Class ProgressFaderDoubleFeatureTests

@@ -157,6 +157,30 @@ Public Class NumColorSliderTests
         Assert.Equal(CInt(slider.Value), CInt(box.Value))
         Assert.Equal({CByte(77), slider.Value}, reported)
     End Sub
+
+    <Fact>
+    Sub BoxTakesTheSlidersValueOnReleaseBeforeATick()
+        Dim n As New NumColorSlider
+        Dim slider = Child(Of ColorSlider)(n, "ColorSlider1")
+        Down(slider, 10, 3)
+        Move(slider, slider.Width - 10, 3)
+        Up(slider, slider.Width - 10, 3)
+        Assert.Equal(CInt(slider.Value), CInt(Child(Of NumericUpDown)(n, "numValue").Value))
+        Assert.Equal(slider.Value, n.Value)
+    End Sub
+
+    <Fact>
+    Sub ValueSetFromCodeShowsInTheBoxWithoutAnEvent()
+        Dim n As New NumColorSlider
+        Dim reported As New List(Of Byte)
+        AddHandler n.OnValueChanged, Sub(s, v) reported.Add(v)
+        Dim box = Child(Of NumericUpDown)(n, "numValue")
+        n.Value = 50
+        Assert.Equal(50D, box.Value)
+        Assert.Empty(reported)
+        box.UpButton()
+        Assert.Equal(51, CInt(n.Value))
+    End Sub
 End Class
 
 Public Class ParameterChooserTests
