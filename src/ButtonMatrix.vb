@@ -237,7 +237,7 @@ Imports System.Drawing.Drawing2D
         If (btn.HighLighted = True) Then _ForeColor = SystemBrushes.Highlight
 
         ' Numbers are shown 1-based to match PaintCell.
-        g.DrawString((btn.CellIndex + 1).ToString, Me.Font, _ForeColor, pxX + 2, pxY + 2)
+        If _ShowCellID Then g.DrawString((btn.CellIndex + 1).ToString, Me.Font, _ForeColor, pxX + 2, pxY + 2)
 
         If btn.Enabled = False Then
             Dim path As GraphicsPath = Me.RoundedRectangle(rect, 8)
@@ -265,7 +265,7 @@ Imports System.Drawing.Drawing2D
         g.FillRectangle(SystemBrushes.ControlDark, rect2)
         g.DrawRectangle(SystemPens.ControlDarkDark, rect2)
 
-        g.DrawString((CellIndex + 1).ToString, Me.Font, SystemBrushes.ControlLightLight, pxX + 2, pxY + 2)
+        If _ShowCellID Then g.DrawString((CellIndex + 1).ToString, Me.Font, SystemBrushes.ControlLightLight, pxX + 2, pxY + 2)
     End Sub
 
 

@@ -228,7 +228,7 @@ Public Class GroupedListBox
                                 g.FillRectangle(SystemBrushes.ControlLightLight, ButtonRect)
                             End If
                         End If
-                        If Not item.ButtonImage Is Nothing Then
+                        If _ShowItemButtons And Not item.ButtonImage Is Nothing Then
                             g.DrawImage(item.ButtonImage, ImageRect)
                             drawnbuttonImage = True
                         End If
@@ -238,7 +238,7 @@ Public Class GroupedListBox
 
                 ' drawnbuttonImage stops the hover branch and this line from drawing the icon
                 ' twice.
-                If item.AlwaysShowButtonImage And Not item.ButtonImage Is Nothing And Not drawnbuttonImage Then
+                If _ShowItemButtons And item.AlwaysShowButtonImage And Not item.ButtonImage Is Nothing And Not drawnbuttonImage Then
                     g.DrawImage(item.ButtonImage, ImageRect)
                 End If
 
@@ -394,7 +394,7 @@ Public Class GroupedListBox
             ' The comparisons are strict, so a point exactly on a row edge matches no row.
             If e.X > itemRect.X And e.Y > itemRect.Y And e.X < itemRect.Right And e.Y < itemRect.Bottom Then
                 Dim ButtonRect As Rectangle = GetItemButtonRect(itemRect)
-                If e.X > ButtonRect.X And e.Y > ButtonRect.Y And e.X < ButtonRect.Right And e.Y < ButtonRect.Bottom Then
+                If _ShowItemButtons And e.X > ButtonRect.X And e.Y > ButtonRect.Y And e.X < ButtonRect.Right And e.Y < ButtonRect.Bottom Then
                     mouseOverItemButton = True
                 End If
 

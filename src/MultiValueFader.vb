@@ -112,6 +112,7 @@ Public Class MultiValueFader
         End Get
         Set(value As Single)
             _Max = value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -497,10 +498,12 @@ Public Class MultiValueFader
         MyBase.OnPaint(e)
 
         Dim rect As Rectangle = Me.ClientRectangle
-        Dim backBrush As New SolidBrush(Color.FromArgb(30, 30, 30))
-        e.Graphics.FillRectangle(backBrush, rect)
+        If _DrawBackground Then
+            Dim backBrush As New SolidBrush(Color.FromArgb(30, 30, 30))
+            e.Graphics.FillRectangle(backBrush, rect)
 
-        GDIHelper.GDITools.DrawInnerDropShadow(Color.FromArgb(128, 10, 10, 10), 5, rect, e.Graphics, Nothing)
+            GDIHelper.GDITools.DrawInnerDropShadow(Color.FromArgb(128, 10, 10, 10), 5, rect, e.Graphics, Nothing)
+        End If
 
         If _Orientation = Windows.Forms.Orientation.Horizontal Then
             DrawHorizontal(e)

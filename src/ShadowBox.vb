@@ -123,8 +123,10 @@ Public Class ShadowBox
         Dim MainRect As New Rectangle(ClientRectangle.X, ClientRectangle.Y, ClientRectangle.Width - 1, ClientRectangle.Height)
         DrawInnerDropShadow(ShadowColor, ShadowSize, MainRect, g, OutlinePath)
 
-        Dim brush As New Drawing2D.LinearGradientBrush(MainRect, SystemColors.ControlDarkDark, SystemColors.ControlLight, Drawing2D.LinearGradientMode.Vertical)
-        g.DrawPath(New Pen(brush, 1), OutlinePath)
+        If _DrawBevel Then
+            Dim brush As New Drawing2D.LinearGradientBrush(MainRect, SystemColors.ControlDarkDark, SystemColors.ControlLight, Drawing2D.LinearGradientMode.Vertical)
+            g.DrawPath(New Pen(brush, 1), OutlinePath)
+        End If
 
     End Sub
 

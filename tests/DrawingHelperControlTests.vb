@@ -52,6 +52,16 @@ Public Class ShadowBoxTests
         Assert.True(Darkness(bmp.GetPixel(3, 40)) > Darkness(bmp.GetPixel(60, 40)))
         Assert.True(Darkness(bmp.GetPixel(60, 3)) > Darkness(bmp.GetPixel(60, 40)))
     End Sub
+
+    <Fact>
+    Sub BevelOutlineShowsOnlyWithDrawBevel()
+        Dim box As New ShadowBox With {.Size = New Size(120, 80), .BackColor = Color.White}
+        Dim bevelled = Paint(box)
+        box.DrawBevel = False
+        Dim plain = Paint(box)
+        Assert.NotEqual(bevelled.GetPixel(60, 79), plain.GetPixel(60, 79))
+        Assert.Equal(bevelled.GetPixel(60, 40), plain.GetPixel(60, 40))
+    End Sub
 End Class
 
 Public Class MultiValueFaderTests
@@ -97,6 +107,25 @@ Public Class MultiValueFaderTests
         Assert.Equal(0.3F, objs(0).Level, 3)
         Assert.True(objs(2).Level > 0.5F)
         Assert.Equal(objs(1).Level - objs(0).Level, objs(2).Level - objs(1).Level, 3)
+    End Sub
+
+    <Fact>
+    Sub DrawBackgroundSwitchesTheDarkFillAndMaxRepaints()
+        Dim objs As Fixture() = Nothing
+        Dim f = Fader({0.5F}, objs)
+        Assert.NotEqual(f.BackColor.ToArgb(), Paint(f).GetPixel(20, 2).ToArgb())
+        f.DrawBackground = False
+        Assert.Equal(f.BackColor.ToArgb(), Paint(f).GetPixel(20, 2).ToArgb())
+
+        Dim painted = 0
+        AddHandler f.Paint, Sub(s, e) painted += 1
+        Dim form = ShownIn(f)
+        PumpUntil(Function() painted > 0)
+        painted = 0
+        f.Max = 2
+        PumpUntil(Function() painted > 0)
+        form.Close()
+        Assert.Equal(1, painted)
     End Sub
 End Class
 

@@ -77,6 +77,15 @@ Module Lookup
     Function Darkness(c As Color) As Integer
         Return 765 - c.R - c.G - c.B
     End Function
+
+    Function SamePixels(a As Bitmap, b As Bitmap) As Boolean
+        For x = 0 To a.Width - 1
+            For y = 0 To a.Height - 1
+                If a.GetPixel(x, y) <> b.GetPixel(x, y) Then Return False
+            Next
+        Next
+        Return True
+    End Function
 End Module
 
 ''' <summary>

@@ -61,6 +61,15 @@ Public Class ButtonMatrixTests
     End Sub
 
     <Fact>
+    Sub CellNumbersShowOnlyWithShowCellID()
+        Dim items As List(Of ButtonGroupItem) = Nothing
+        Dim m = Matrix(items)
+        Dim withNumbers = Paint(m)
+        m.ShowCellID = False
+        Assert.False(SamePixels(withNumbers, Paint(m)))
+    End Sub
+
+    <Fact>
     Sub DragBeyondTwelvePixelsBeginsADragAndTheWheelScrolls()
         Dim items As List(Of ButtonGroupItem) = Nothing
         Dim m = Matrix(items)
@@ -254,6 +263,22 @@ Public Class GroupedListBoxTests
         Click(l, 20, 2 * h + h \ 2)
         Click(l, 20, 2 * h + h \ 2)
         Assert.Equal({"item 1", "button 1", "item 2", "selected 2", "item 2"}, log)
+    End Sub
+
+    <Fact>
+    Sub WithoutItemButtonsTheButtonsPlaceIsTheRow()
+        Dim l = ListBox(1)
+        Dim h = l.Font.Height + l.SubTextFont.Height + 15
+        Dim log As New List(Of String)
+        AddHandler l.OnItemClicked, Sub(s, i) log.Add("item " & i)
+        AddHandler l.OnItemButtonClicked, Sub(s, i) log.Add("button " & i)
+        Move(l, 200 - 20, h + h \ 2, MouseButtons.None)
+        Dim withButton = Paint(l)
+        l.ShowItemButtons = False
+        Move(l, 200 - 20, h + h \ 2, MouseButtons.None)
+        Assert.False(SamePixels(withButton, Paint(l)))
+        Click(l, 200 - 20, h + h \ 2)
+        Assert.Equal({"item 1"}, log)
     End Sub
 
     <Fact>

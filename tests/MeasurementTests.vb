@@ -61,15 +61,6 @@ Public Class InputLabelTests
             Measurement.CurrentSystem = MeasureSystem.Metric
         End Try
     End Sub
-
-    Private Shared Function SamePixels(a As Bitmap, b As Bitmap) As Boolean
-        For x = 0 To a.Width - 1
-            For y = 0 To a.Height - 1
-                If a.GetPixel(x, y) <> b.GetPixel(x, y) Then Return False
-            Next
-        Next
-        Return True
-    End Function
 End Class
 
 Public Class MeasureTextboxTests
