@@ -123,6 +123,7 @@ Public Class CategoryListView
     End Sub
     Public Sub UpdateItems()
         If DontChange Then Exit Sub
+        MouseOverItem = -1
         GroupSortedList.Clear()
         For Each I As Object In Items
             GroupSortedList.Add(CType(I, CategoryListViewItem))

@@ -136,6 +136,7 @@ Public Class GroupedListBox
 
 
     Public Sub UpdateItems()
+        mouseOverItem = -1
         ' Every row, group headers included, gets this height. With font heights of 17 and 13 it
         ' is 45 px.
         itemHeight = Font.Height + SubTextFont.Height + 15

@@ -112,6 +112,7 @@ Public Class HorzImageList
             Scrollbar.Minimum = 0
         Else
             Scrollbar.Visible = False
+            Scrollbar.Value = 0
         End If
         ' A newly added item always becomes the selection.
         SelectedIndex = Items.Count - 1
@@ -138,6 +139,7 @@ Public Class HorzImageList
                 Scrollbar.Minimum = 0
             Else
                 Scrollbar.Visible = False
+                Scrollbar.Value = 0
             End If
         End If
     End Sub
@@ -147,6 +149,7 @@ Public Class HorzImageList
         Items.Clear()
         Invalidate()
         Scrollbar.Visible = False
+        Scrollbar.Value = 0
         ' Raised even if nothing was selected before.
         RaiseEvent OnSelectionChange(Me, New System.EventArgs())
     End Sub
@@ -271,6 +274,7 @@ Public Class HorzImageList
             Scrollbar.Minimum = 0
         Else
             Scrollbar.Visible = False
+            Scrollbar.Value = 0
         End If
     End Sub
     Private Sub HorzImageList_DragOver(sender As Object, e As DragEventArgs) Handles MyBase.DragOver

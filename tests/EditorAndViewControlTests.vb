@@ -21,6 +21,20 @@ Public Class HorzImageListTests
         Assert.Equal(-1, l.SelectedIndex)
         Assert.Equal(5, changes)
     End Sub
+
+    <Fact>
+    Sub FirstTileIsClickableAgainOnceTheRestFits()
+        Dim l As New HorzImageList With {.Size = New Size(408, 84)}
+        For i = 1 To 6
+            l.AddItem(New HorzImageListItem With {.Name = "tile " & i})
+        Next
+        Dim bar = CType(GetType(HorzImageList).GetField("Scrollbar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(l), HScrollBar)
+        bar.Value = 100
+        l.DeleteSelected()
+        Move(l, 10, 20, MouseButtons.None)
+        Up(l, 10, 20)
+        Assert.Equal(0, l.SelectedIndex)
+    End Sub
 End Class
 
 Public Class LayerGridTests

@@ -112,6 +112,22 @@ Public Class CategoryListViewTests
         Up(v, c.Rect.X + 5, c.Rect.Y + 5)
         Assert.Same(c, clicked)
     End Sub
+
+    <Fact>
+    Sub ReleaseAfterTheHostRemovesTheClickedTileRaisesNothing()
+        Dim v As New CategoryListView With {.Size = New Size(600, 400)}
+        Dim a As New CategoryListViewItem With {.Text = "a"}
+        v.Items.Add(a)
+        Dim clicks = 0
+        AddHandler v.OnItemClicked, Sub(s, i)
+                                        clicks += 1
+                                        v.Items.Remove(i)
+                                    End Sub
+        Move(v, a.Rect.X + 5, a.Rect.Y + 5, MouseButtons.None)
+        Up(v, a.Rect.X + 5, a.Rect.Y + 5)
+        Up(v, a.Rect.X + 5, a.Rect.Y + 5)
+        Assert.Equal(1, clicks)
+    End Sub
 End Class
 
 Public Class CircleKnopTests
@@ -279,6 +295,22 @@ Public Class GroupedListBoxTests
         Assert.False(SamePixels(withButton, Paint(l)))
         Click(l, 200 - 20, h + h \ 2)
         Assert.Equal({"item 1"}, log)
+    End Sub
+
+    <Fact>
+    Sub ReleaseAfterTheHostRemovesTheLastRowRaisesNothing()
+        Dim l = ListBox(2)
+        Dim h = l.Font.Height + l.SubTextFont.Height + 15
+        Dim log As New List(Of String)
+        AddHandler l.OnItemClicked, Sub(s, i) log.Add("item " & i)
+        AddHandler l.OnItemButtonClicked, Sub(s, i)
+                                              log.Add("button " & i)
+                                              l.Items.Remove(l.Items(i))
+                                          End Sub
+        Move(l, 200 - 20, 2 * h + h \ 2, MouseButtons.None)
+        Click(l, 200 - 20, 2 * h + h \ 2)
+        Click(l, 200 - 20, 2 * h + h \ 2)
+        Assert.Equal({"button 2"}, log)
     End Sub
 
     <Fact>
