@@ -45,8 +45,8 @@ Public Class ProgrammerPanTiltControl
     Protected Overrides Sub OnButtonWasClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         MyBase.OnButtonWasClicked(sender, e)
         ' Both branches are empty, so clicks get only the base class handling.
-        Select Case sender
-            Case CenterButton
+        Select Case True
+            Case sender Is CenterButton
 
             Case Else
 

@@ -46,6 +46,7 @@ Public Class ProgrammerWheelsControl
 
     Public Sub SetSelectedImage(Index As Integer)
         Me.ImageSelector1.SelectedIndex = Index
+        Me.ImageSelector1.Invalidate()
     End Sub
 
 End Class

@@ -10,9 +10,9 @@ Namespace Syncronorm.Controls
         Public Event OnChangeSelectedIndex(Sender As Object, e As EventArgs)
 
         ''' <summary>
-        ''' Read at each paint and click; call Invalidate after changing it.
+        ''' Read at each paint and click; adding, removing or clearing items repaints the control.
         ''' </summary>
-        Public Items As New List(Of ButtonGroupItem)
+        Public WithEvents Items As New ObjectModel.ObservableCollection(Of ButtonGroupItem)
         Public Property DrawText As Boolean = True
         Public Property IconSize As Integer = 16
         Public Property MultiSelect As Boolean = False
@@ -30,6 +30,10 @@ Namespace Syncronorm.Controls
 
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw, True)
+        End Sub
+
+        Private Sub Items_CollectionChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs) Handles Items.CollectionChanged
+            Invalidate()
         End Sub
 
         Private Function ItemRect(index As Integer) As Rectangle

@@ -32,7 +32,7 @@ Public Class ProgrammerBaseControlTests
         Return p
     End Function
 
-    Private Shared Sub ClickAt(p As Control, pt As Point)
+    Friend Shared Sub ClickAt(p As Control, pt As Point)
         Move(p, pt.X, pt.Y, MouseButtons.None)
         Down(p, pt.X, pt.Y)
         Up(p, pt.X, pt.Y)
@@ -96,6 +96,22 @@ Public Class ProgrammerBaseControlTests
         Fire(Child(Of Button)(p, "btnFX"), "OnClick", EventArgs.Empty)
         Assert.Equal("fx", p.Log.Last())
         form.Close()
+    End Sub
+
+    <Fact>
+    Sub SelectorRepaintsWhenTheIdCountChanges()
+        Dim p = Panel(450)
+        Dim selector = Child(Of SNButtonGroup)(p, "bgParID")
+        p.Count_ParameterID = 4
+        Dim painted = 0
+        AddHandler selector.Paint, Sub(s, e) painted += 1
+        Dim form = ShownIn(p)
+        PumpUntil(Function() painted > 0)
+        painted = 0
+        p.Count_ParameterID = 6
+        PumpUntil(Function() painted > 0)
+        form.Close()
+        Assert.True(painted > 0)
     End Sub
 End Class
 
@@ -186,6 +202,9 @@ Public Class ProbePanTilt
     Protected Overrides Sub PanTiltUp(button As MouseButtons, x As Single, y As Single)
         Log.Add($"up {x:0.0} {y:0.0}")
     End Sub
+    Protected Overrides Sub OnButtonClick(sender As Object, e As EventArgs)
+        Log.Add("button " & CType(sender, TProgrammerFaderButton).Text)
+    End Sub
 End Class
 
 Public Class ProgrammerPanTiltControlTests
@@ -201,5 +220,18 @@ Public Class ProgrammerPanTiltControlTests
         Move(picker, (picker.Width - 1) \ 2, 0)
         Up(picker, picker.Width - 1, picker.Height - 1)
         Assert.Equal({"down 0.0 0.0", "move 0.5 0.0", "up 1.0 1.0"}, c.Log)
+    End Sub
+
+    <Fact>
+    Sub EnabledCenterButtonReachesOnButtonClick()
+        Dim c As New ProbePanTilt With {.Size = New Size(320, 260)}
+        For Each b In c.Buttons
+            b.Enabled = True
+        Next
+        c.UpdateButtons()
+        c.UpdateButtons()
+        Dim r = c.Buttons(0).ClientRect
+        ProgrammerBaseControlTests.ClickAt(c, New Point(r.X + 3, r.Y + 3))
+        Assert.Equal({"button Center"}, c.Log)
     End Sub
 End Class
