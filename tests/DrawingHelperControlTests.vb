@@ -116,16 +116,7 @@ Public Class MultiValueFaderTests
         Assert.NotEqual(f.BackColor.ToArgb(), Paint(f).GetPixel(20, 2).ToArgb())
         f.DrawBackground = False
         Assert.Equal(f.BackColor.ToArgb(), Paint(f).GetPixel(20, 2).ToArgb())
-
-        Dim painted = 0
-        AddHandler f.Paint, Sub(s, e) painted += 1
-        Dim form = ShownIn(f)
-        PumpUntil(Function() painted > 0)
-        painted = 0
-        f.Max = 2
-        PumpUntil(Function() painted > 0)
-        form.Close()
-        Assert.Equal(1, painted)
+        Assert.True(RepaintsAfter(f, f, Sub() f.Max = 2))
     End Sub
 End Class
 

@@ -52,6 +52,21 @@ Module Input
     End Sub
 
     ''' <summary>
+    ''' Shows the host on a form and tells whether ctl, inside it, repaints after change.
+    ''' </summary>
+    Function RepaintsAfter(host As Control, ctl As Control, change As Action) As Boolean
+        Dim painted = 0
+        AddHandler ctl.Paint, Sub(s, e) painted += 1
+        Dim form = ShownIn(host)
+        PumpUntil(Function() painted > 0)
+        painted = 0
+        change()
+        PumpUntil(Function() painted > 0)
+        form.Close()
+        Return painted > 0
+    End Function
+
+    ''' <summary>
     ''' Paints the control into a bitmap of its size.
     ''' </summary>
     Function Paint(ctl As Control) As Bitmap

@@ -103,15 +103,7 @@ Public Class ProgrammerBaseControlTests
         Dim p = Panel(450)
         Dim selector = Child(Of SNButtonGroup)(p, "bgParID")
         p.Count_ParameterID = 4
-        Dim painted = 0
-        AddHandler selector.Paint, Sub(s, e) painted += 1
-        Dim form = ShownIn(p)
-        PumpUntil(Function() painted > 0)
-        painted = 0
-        p.Count_ParameterID = 6
-        PumpUntil(Function() painted > 0)
-        form.Close()
-        Assert.True(painted > 0)
+        Assert.True(RepaintsAfter(p, selector, Sub() p.Count_ParameterID = 6))
     End Sub
 End Class
 

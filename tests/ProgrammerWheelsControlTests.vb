@@ -45,14 +45,6 @@ Public Class ProgrammerWheelsControlTests
         Dim w As New ProbeWheels
         Dim strip = Child(Of ImageSelector)(w, "ImageSelector1")
         w.SetImageList(New List(Of Image) From {New Bitmap(8, 8), New Bitmap(8, 8)})
-        Dim painted = 0
-        AddHandler strip.Paint, Sub(s, e) painted += 1
-        Dim form = ShownIn(w)
-        PumpUntil(Function() painted > 0)
-        painted = 0
-        w.SetSelectedImage(0)
-        PumpUntil(Function() painted > 0)
-        form.Close()
-        Assert.True(painted > 0)
+        Assert.True(RepaintsAfter(w, strip, Sub() w.SetSelectedImage(0)))
     End Sub
 End Class
