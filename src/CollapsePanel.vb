@@ -9,7 +9,7 @@ Public Class CollapsePanel
     Private FHeaderColorUp As Color = Color.DarkGray
     Private FHeaderColorDown As Color = Color.FromArgb(64, 64, 64)
     Private FHeaderText As String = "MyRentelinPanel"
-    Private FHeaderFontColor As Color
+    Private FHeaderFontColor As Color = Color.White
 
     Public Property HeaderHeight As Single
         Get

@@ -81,7 +81,7 @@ Public Class GradientPicker
 
         ' With a width of 328, PickRect is 318 wide. Position 0.5 gives x = 164, so the 10-pixel
         ' button spans 159..169 with its tip over that point of the gradient.
-        Dim x As Integer = CInt(Position * (PickRect.Width) + 5)
+        Dim x As Integer = CInt(Position * (PickRect.Width) + PickRect.Left)
 
         Return New Rectangle(x - 5, BoderRect.Top, ButtonWidth, 15)
     End Function
@@ -196,8 +196,8 @@ Public Class GradientPicker
                 ' Only inner markers move. Clamping to 0.01..0.99 keeps a dragged marker inner, so
                 ' it stays draggable and never lands on an endpoint.
                 If SelectedItem.Position < 1 And SelectedItem.Position > 0 Then
-                    ' A fraction of the full width, e.g. X 164 of 328 gives 0.5.
-                    SelectedItem.Position = Clamp(e.X / MyRectangle.Width, 0.01, 0.99)
+                    ' A fraction of the full width from its left edge, e.g. X 164 of 328 gives 0.5.
+                    SelectedItem.Position = Clamp((e.X - MyRectangle.Left) / MyRectangle.Width, 0.01, 0.99)
                     SortList()
                     RaiseEvent OnGradientChanged(Me, New EventArgs)
                     Me.Invalidate()
@@ -211,7 +211,7 @@ Public Class GradientPicker
         Dim Pick As GradientItem = GetItemAtPos(e.Location)
 
         If Pick Is Nothing Then
-            SelectedItem = AddItem(e.X / MyRectangle.Width, Color.Red)
+            SelectedItem = AddItem((e.X - MyRectangle.Left) / MyRectangle.Width, Color.Red)
             RaiseEvent OnSelectionChanged(Me, New EventArgs)
             ' The new marker was appended, so sorting restores the order ColorBlend needs.
             SortList()

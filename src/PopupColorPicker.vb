@@ -40,7 +40,7 @@ Public Class PopupColorPicker
     Private Sub PopupColorPicker_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ModalForm = New Form()
         ModalForm.Width = PopupWidth
-        ModalForm.Height = 250
+        ModalForm.Height = PopupHeight
         ' Keeps the chart from picking while it is set up and the cursor is moved.
         p.DontChange = True 
         p.Width = PopupWidth

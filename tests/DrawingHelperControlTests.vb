@@ -260,7 +260,7 @@ End Class
 
 Public Class PopupColorPickerTests
     <Fact>
-    Sub PressOpensTheChartMovePicksAndReleaseCloses()
+    Sub PressOpensTheChartMovePicksTheColourShownAndReleaseCloses()
         Dim form As New Form With {.ClientSize = New Size(100, 100), .StartPosition = FormStartPosition.Manual, .Location = New Point(0, 0)}
         Dim picker As New PopupColorPicker With {.Location = New Point(10, 10), .Size = New Size(30, 20)}
         form.Controls.Add(picker)
@@ -268,12 +268,14 @@ Public Class PopupColorPickerTests
         Dim changes = 0
         AddHandler picker.OnColorChange, Sub(s, e) changes += 1
         Dim chartTop = 0
+        Dim shown As Bitmap = Nothing
         Dim idle As EventHandler = Nothing
         idle = Sub(s, e)
                                        Dim chart = picker.ModalForm.Controls(0)
                                        If Not chart.Visible Then Return
                                        RemoveHandler Application.Idle, idle
                                        chartTop = picker.ModalForm.Top
+                                       shown = Paint(chart)
                                        Move(chart, 20 + 140, 100, MouseButtons.None)
                                        Up(chart, 160, 100)
                                    End Sub
@@ -285,6 +287,7 @@ Public Class PopupColorPickerTests
         Assert.True(changes >= 1)
         Assert.Equal(0.5, New HSLColor(picker.SelectedColor).Hue, 1)
         Assert.Equal(picker.SelectedColor.ToArgb(), picker.BackColor.ToArgb())
+        Assert.Equal(shown.GetPixel(160, 100).ToArgb(), picker.SelectedColor.ToArgb())
     End Sub
 End Class
 

@@ -175,6 +175,14 @@ Public Class CollapsePanelTests
         p.Collapsed = False
         Assert.Equal(150, p.Height)
     End Sub
+
+    <Fact>
+    Sub HoveredHeaderShowsItsArrowAndCaption()
+        Dim p As New CollapsePanel With {.Size = New Size(200, 150)}
+        Dim header = Child(Of PictureBox)(p, "Header")
+        Fire(header, "OnMouseEnter", EventArgs.Empty)
+        Assert.Equal(Color.White.ToArgb(), Paint(header).GetPixel(10, 13).ToArgb())
+    End Sub
 End Class
 
 Public Class ColorSliderTests
@@ -247,6 +255,20 @@ Public Class GradientPickerTests
         Down(g, x, 5)
         Fire(g, "OnMouseDoubleClick", Mouse(x, 5, clicks:=2))
         Assert.Equal(2, g.Gradient.Count)
+    End Sub
+
+    <Fact>
+    Sub ExternPaintMarkersAreHitWhereTheHostDrewThem()
+        Dim g As New GradientPicker With {.Size = New Size(300, 60), .ExternPaint = True}
+        Using bmp As New Bitmap(300, 60), gr = Graphics.FromImage(bmp)
+            g.GradientPicker_ExternPaint(New Rectangle(100, 10, 180, 40), gr)
+        End Using
+        Down(g, 102, 15)
+        Assert.Same(g.Gradient(0), g.SelectedItem)
+        Fire(g, "OnMouseDoubleClick", Mouse(190, 40, clicks:=2))
+        Assert.Equal(0.5F, g.SelectedItem.Position, 2)
+        Move(g, 100 + 36, 15)
+        Assert.Equal(0.2F, g.SelectedItem.Position, 2)
     End Sub
 End Class
 

@@ -26,6 +26,8 @@ Public Class TTimeCodeTests
     <InlineData(3725.5, TimeCodeResolution.FPS30, "01:02:05:15")>
     <InlineData(0.0, TimeCodeResolution.FPS24, "00:00:00:00")>
     <InlineData(86399.99, TimeCodeResolution.FPS30, "23:59:59:29")>
+    <InlineData(2.3, TimeCodeResolution.FPS30, "00:00:02:09")>
+    <InlineData(4 + 10 / 30, TimeCodeResolution.FPS30, "00:00:04:10")>
     Sub TextIsHoursMinutesSecondsAndFrames(seconds As Double, resolution As TimeCodeResolution, text As String)
         Assert.Equal(text, New TTimeCode(seconds, resolution).ToFullTimecodeString())
     End Sub
