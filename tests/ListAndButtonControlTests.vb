@@ -283,13 +283,25 @@ Public Class GroupedListBoxTests
         Return l
     End Function
 
-    <Fact>
-    Sub ClicksReportItemsButtonsAndSelection()
-        Dim l = ListBox(2)
-        Dim h = l.Font.Height + l.SubTextFont.Height + 15
+    Private Shared Function RowHeight(l As GroupedListBox) As Integer
+        Return l.Font.Height + l.SubTextFont.Height + 15
+    End Function
+
+    ''' <summary>
+    ''' Records each item click and item-button click as "item N" or "button N".
+    ''' </summary>
+    Private Shared Function ClickLog(l As GroupedListBox) As List(Of String)
         Dim log As New List(Of String)
         AddHandler l.OnItemClicked, Sub(s, i) log.Add("item " & i)
         AddHandler l.OnItemButtonClicked, Sub(s, i) log.Add("button " & i)
+        Return log
+    End Function
+
+    <Fact>
+    Sub ClicksReportItemsButtonsAndSelection()
+        Dim l = ListBox(2)
+        Dim h = RowHeight(l)
+        Dim log = ClickLog(l)
         AddHandler l.OnSelectedIndexChanged, Sub(s, e) log.Add("selected " & l.SelectedIndex)
         Paint(l)
         For Each pt In {New Point(20, h \ 2), New Point(20, h + h \ 2), New Point(200 - 20, h + h \ 2)}
@@ -306,10 +318,8 @@ Public Class GroupedListBoxTests
     <Fact>
     Sub WithoutItemButtonsTheButtonsPlaceIsTheRow()
         Dim l = ListBox(1)
-        Dim h = l.Font.Height + l.SubTextFont.Height + 15
-        Dim log As New List(Of String)
-        AddHandler l.OnItemClicked, Sub(s, i) log.Add("item " & i)
-        AddHandler l.OnItemButtonClicked, Sub(s, i) log.Add("button " & i)
+        Dim h = RowHeight(l)
+        Dim log = ClickLog(l)
         Move(l, 200 - 20, h + h \ 2, MouseButtons.None)
         Dim withButton = Paint(l)
         l.ShowItemButtons = False
@@ -322,13 +332,9 @@ Public Class GroupedListBoxTests
     <Fact>
     Sub ReleaseAfterTheHostRemovesTheLastRowRaisesNothing()
         Dim l = ListBox(2)
-        Dim h = l.Font.Height + l.SubTextFont.Height + 15
-        Dim log As New List(Of String)
-        AddHandler l.OnItemClicked, Sub(s, i) log.Add("item " & i)
-        AddHandler l.OnItemButtonClicked, Sub(s, i)
-                                              log.Add("button " & i)
-                                              l.Items.Remove(l.Items(i))
-                                          End Sub
+        Dim h = RowHeight(l)
+        Dim log = ClickLog(l)
+        AddHandler l.OnItemButtonClicked, Sub(s, i) l.Items.Remove(l.Items(i))
         Move(l, 200 - 20, 2 * h + h \ 2, MouseButtons.None)
         Click(l, 200 - 20, 2 * h + h \ 2)
         Click(l, 200 - 20, 2 * h + h \ 2)
@@ -339,7 +345,7 @@ Public Class GroupedListBoxTests
     Sub RowsScrollWhenTheyOverflow()
         Dim l = ListBox(10)
         Dim form = ShownIn(l)
-        Dim h = l.Font.Height + l.SubTextFont.Height + 15
+        Dim h = RowHeight(l)
         Dim clicked As New List(Of Integer)
         AddHandler l.OnItemClicked, Sub(s, i) clicked.Add(i)
         For n = 1 To 50
