@@ -160,16 +160,18 @@ Public Class CategoryListView
         Dim h As Integer = Y + ItemBorder + ItemSize.Height
 
         ' The scrollbar only shows when the content is too tall and there is more than one row.
-        ' For example, h = 800 with a height of 416 gives Maximum 384, and Col = 2 gives
-        ' LargeChange 192.
+        ' For example, h = 800 with a height of 416 gives a range of 384, and Col = 2 gives
+        ' LargeChange 192. The thumb reaches Maximum - LargeChange + 1, so Maximum is 575.
         If h > ClientRectangle.Height And Col > 0 Then
             Scrollbar.Visible = True
             Scrollbar.Minimum = 0
             Scrollbar.Maximum = h - ClientRectangle.Height
             Scrollbar.SmallChange = 100
             Scrollbar.LargeChange = CInt(Scrollbar.Maximum / (Col))
+            Scrollbar.Maximum += Scrollbar.LargeChange - 1
         Else
             Scrollbar.Visible = False
+            Scrollbar.Value = 0
         End If
         Invalidate()
     End Sub
@@ -220,9 +222,10 @@ Public Class CategoryListView
                 Dim ImageRect As New Rectangle(0, 0, 0, 0)
                 If Item.Image IsNot Nothing Then
                     ' Height of a 16:9 frame at the image's own width. For a 1600×1200 image that
-                    ' is 900, HeightDiff is 150 and the drawn size is 250×188, moved up 150 px.
+                    ' is 900, the drawn size is 250×188, and HeightDiff is 150 px of the image,
+                    ' 23 px at the tile's scale, so it is moved up 23 px.
                     Dim FullItemWidth As Integer = CInt(Item.Image.Width / (160 / 90))
-                    Dim HeightDiff As Integer = CInt((Item.Image.Height - (FullItemWidth)) * 0.5)
+                    Dim HeightDiff As Integer = CInt((Item.Image.Height - (FullItemWidth)) * 0.5 * Item.Rect.Width / Item.Image.Width)
                     Dim ImgSize As Size = New Size(Item.Rect.Width, Item.Rect.Width * (Item.Image.Height / Item.Image.Width))
                     Dim p = New Point(Item.Rect.X, Item.Rect.Y - HeightDiff)
                     ImageRect = New Rectangle(p, ImgSize)
@@ -255,8 +258,8 @@ Public Class CategoryListView
         If Scrollbar.Visible Then
             If e.Delta < 0 Then
                 ' Each wheel notch scrolls SmallChange (100 px) whatever the delta size, clamped
-                ' to the range.
-                Scrollbar.Value = Math.Min(Scrollbar.Maximum, Scrollbar.Value + Scrollbar.SmallChange)
+                ' to the range the thumb reaches.
+                Scrollbar.Value = Math.Min(Scrollbar.Maximum - Scrollbar.LargeChange + 1, Scrollbar.Value + Scrollbar.SmallChange)
             Else
                 Scrollbar.Value = Math.Max(Scrollbar.Minimum, Scrollbar.Value - Scrollbar.SmallChange)
             End If

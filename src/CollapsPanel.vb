@@ -41,6 +41,7 @@ Public Class CollapsPanel
             Return _Expandet
         End Get
         Set(value As Boolean)
+            If value = _Expandet Then Exit Property
             _Expandet = value
             If _Expandet = False Then
                 ' The expanded height is kept so that setting Expandet back to True can restore

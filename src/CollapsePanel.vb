@@ -60,6 +60,7 @@ Public Class CollapsePanel
             Return FCollapsed
         End Get
         Set(value As Boolean)
+            If value = FCollapsed Then Exit Property
             If value Then
                 Collapse()
             Else

@@ -215,6 +215,7 @@ Public Class GradientPicker
             RaiseEvent OnSelectionChanged(Me, New EventArgs)
             ' The new marker was appended, so sorting restores the order ColorBlend needs.
             SortList()
+            RaiseEvent OnGradientChanged(Me, New EventArgs)
             Me.Invalidate()
         Else
             ' At least one inner marker must exist, so both endpoints remain.
@@ -224,8 +225,10 @@ Public Class GradientPicker
                     ' Count - 1 are the endpoints only because the list is sorted.
                     If Gradient.IndexOf(SelectedItem) <> 0 And Gradient.IndexOf(SelectedItem) <> Gradient.Count - 1 Then
                         Gradient.Remove(SelectedItem)
+                        SelectedItem = Nothing
                         RaiseEvent OnSelectionChanged(Me, New EventArgs)
                         SortList()
+                        RaiseEvent OnGradientChanged(Me, New EventArgs)
                         Me.Invalidate()
                     End If
                 End If
@@ -238,10 +241,11 @@ Public Class GradientPicker
         If e.KeyCode = Keys.Delete Then
             If SelectedItem IsNot Nothing Then
                 ' The markers at 0 and 1 are never deleted. Unlike double-click, this raises no
-                ' event.
+                ' selection event.
                 If SelectedItem.Position < 1 And SelectedItem.Position > 0 Then
                     Gradient.Remove(SelectedItem)
                     SortList()
+                    RaiseEvent OnGradientChanged(Me, New EventArgs)
                     Me.Invalidate()
                 End If
             End If

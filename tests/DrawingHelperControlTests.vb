@@ -298,6 +298,8 @@ Public Class CollapsPanelTests
         Dim panel As New CollapsPanel(hosted, "Head")
         Assert.Same(panel, hosted.Parent.Parent)
         Dim full = panel.Height
+        panel.Expandet = True
+        panel.Expandet = False
         panel.Expandet = False
         Assert.Equal(Child(Of Panel)(panel, "pnHead").Height, panel.ClientSize.Height)
         panel.Expandet = True

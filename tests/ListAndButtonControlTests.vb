@@ -128,6 +128,35 @@ Public Class CategoryListViewTests
         Up(v, a.Rect.X + 5, a.Rect.Y + 5)
         Assert.Equal(1, clicks)
     End Sub
+
+    <Fact>
+    Sub ScrollbarReachesTheLastRowAndReturnsToTopWhenHidden()
+        Dim v As New CategoryListView With {.Size = New Size(600, 400)}
+        For i = 1 To 6
+            v.Items.Add(New CategoryListViewItem With {.Text = CStr(i)})
+        Next
+        Dim sb = v.Controls.OfType(Of VScrollBar)().Single()
+        Assert.True(sb.Visible)
+        sb.Value = sb.Maximum - sb.LargeChange + 1
+        Assert.Equal(v.Height, v.Items(5).Rect.Bottom + CInt(v.ItemBorder) - sb.Value)
+        v.Height = 2000
+        Assert.False(sb.Visible)
+        Assert.Equal(0, sb.Value)
+    End Sub
+
+    <Fact>
+    Sub TallImageIsCentredOnItsTile()
+        Dim img As New Bitmap(100, 400)
+        Using g = Graphics.FromImage(img)
+            g.Clear(Color.Red)
+            g.FillRectangle(Brushes.Lime, 0, 150, 100, 100)
+        End Using
+        Dim v As New CategoryListView With {.Size = New Size(600, 400)}
+        Dim a As New CategoryListViewItem With {.Image = img}
+        v.Items.Add(a)
+        Dim c = Paint(v).GetPixel(a.Rect.X + 125, a.Rect.Y + 50)
+        Assert.True(c.G > c.R)
+    End Sub
 End Class
 
 Public Class CircleKnopTests
@@ -164,12 +193,15 @@ Public Class CollapsePanelTests
     Sub HeaderClickAndCollapsedToggleTheHeight()
         Dim p As New CollapsePanel With {.Size = New Size(200, 150)}
         Dim header = Child(Of PictureBox)(p, "Header")
+        p.Collapsed = False
+        Assert.Equal(150, p.Height)
         Fire(header, "OnClick", EventArgs.Empty)
         Assert.True(p.Collapsed)
         Assert.Equal(header.Height, p.Height)
         Fire(header, "OnClick", EventArgs.Empty)
         Assert.False(p.Collapsed)
         Assert.Equal(150, p.Height)
+        p.Collapsed = True
         p.Collapsed = True
         Assert.Equal(25, p.Height)
         p.Collapsed = False
@@ -225,6 +257,7 @@ Public Class GradientPickerTests
         AddHandler g.OnGradientChanged, Sub(s, e) changes += 1
         Fire(g, "OnMouseDoubleClick", Mouse(150, 30, clicks:=2))
         Assert.Equal(3, g.Gradient.Count)
+        Assert.Equal(1, changes)
         Dim added = g.SelectedItem
         Assert.Same(added, g.Gradient(1))
         Paint(g)
@@ -234,7 +267,7 @@ Public Class GradientPickerTests
         Assert.Equal(0.2F, added.Position, 2)
         Move(g, 400, 5)
         Assert.Equal(0.99F, added.Position, 3)
-        Assert.True(changes >= 2)
+        Assert.True(changes >= 3)
         Assert.Equal({0.0F, 0.99F, 1.0F}, g.Gradient.Select(Function(i) i.Position))
 
         Paint(g)
@@ -246,15 +279,20 @@ Public Class GradientPickerTests
 
         x = CInt(0.99F * 290 + 5)
         Down(g, x, 5)
+        changes = 0
         Fire(g, "OnKeyUp", New KeyEventArgs(Keys.Delete))
         Assert.Equal(2, g.Gradient.Count)
+        Assert.Equal(1, changes)
 
         Fire(g, "OnMouseDoubleClick", Mouse(100, 30, clicks:=2))
         Paint(g)
         x = CInt(g.SelectedItem.Position * 290 + 5)
         Down(g, x, 5)
+        changes = 0
         Fire(g, "OnMouseDoubleClick", Mouse(x, 5, clicks:=2))
         Assert.Equal(2, g.Gradient.Count)
+        Assert.Equal(1, changes)
+        Assert.Null(g.SelectedItem)
     End Sub
 
     <Fact>
