@@ -104,11 +104,11 @@ Public Class HorzImageList
 #Region "Methods"
     Public Sub AddItem(Item As HorzImageListItem)
         Items.Add(Item)
-        Dim MaxLenght As Integer = Items.Count * GetItemWidth()
+        Dim MaxLenght As Integer = Items.Count * (GetItemWidth() + Border)
         If MaxLenght > ClientRectangle.Width Then
             Scrollbar.Visible = True
-            ' Example: six tiles of 75 at width 408 give 450 - 408 + 75 = 117.
-            Scrollbar.Maximum = Items.Count * GetItemWidth() - ClientRectangle.Width + GetItemWidth()
+            ' Example: six tiles of 75 and their gaps at width 408 give 462 - 408 + 75 = 129.
+            Scrollbar.Maximum = Items.Count * (GetItemWidth() + Border) - ClientRectangle.Width + GetItemWidth()
             Scrollbar.Minimum = 0
         Else
             Scrollbar.Visible = False
@@ -131,11 +131,13 @@ Public Class HorzImageList
                 RaiseEvent OnSelectionChange(Me, New System.EventArgs())
             Else
                 SelectedIndex = -1
+                Invalidate()
+                RaiseEvent OnSelectionChange(Me, New System.EventArgs())
             End If
 
-            If Items.Count * GetItemWidth() > ClientRectangle.Width Then
+            If Items.Count * (GetItemWidth() + Border) > ClientRectangle.Width Then
                 Scrollbar.Visible = True
-                Scrollbar.Maximum = Items.Count * GetItemWidth() - ClientRectangle.Width + GetItemWidth()
+                Scrollbar.Maximum = Items.Count * (GetItemWidth() + Border) - ClientRectangle.Width + GetItemWidth()
                 Scrollbar.Minimum = 0
             Else
                 Scrollbar.Visible = False
@@ -268,9 +270,9 @@ Public Class HorzImageList
 
     Private Sub HorzImageList_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         ' Tile width depends on height, so the range is recomputed on every resize.
-        If Items.Count * GetItemWidth() > ClientRectangle.Width Then
+        If Items.Count * (GetItemWidth() + Border) > ClientRectangle.Width Then
             Scrollbar.Visible = True
-            Scrollbar.Maximum = Items.Count * GetItemWidth() - ClientRectangle.Width + GetItemWidth()
+            Scrollbar.Maximum = Items.Count * (GetItemWidth() + Border) - ClientRectangle.Width + GetItemWidth()
             Scrollbar.Minimum = 0
         Else
             Scrollbar.Visible = False

@@ -211,16 +211,17 @@ Public Class LightShutterFrameControl
             Dim R As Single = GetRadius() / 2
             Dim AngleStart As Single = CurrentFrame.Rotation + OffsetAngle
             Dim AngleSweep As Integer = 0
-            ' For top and left the center moves from R to 2R from the control's top or left edge
-            ' as the shift goes from 0 to 1; for right and bottom it moves from 3R down to 2R.
+            ' For top and left the center moves from R before the beam's middle to the middle as
+            ' the shift goes from 0 to 1; for right and bottom it moves from R past it back to it.
+            ' In a square control that is R to 2R from the top or left edge, and 3R down to 2R.
             If CurrentFrame.Index = 0 Then '"T"
-                Center.Y = R + R * OffsetCenterY
+                Center.Y = Center.Y - R + R * OffsetCenterY
             ElseIf CurrentFrame.Index = 1 Then '"R"
-                Center.X = 3 * R - R * OffsetCenterY
+                Center.X = Center.X + R - R * OffsetCenterY
             ElseIf CurrentFrame.Index = 2 Then '"B"
-                Center.Y = 3 * R - R * OffsetCenterY
+                Center.Y = Center.Y + R - R * OffsetCenterY
             ElseIf CurrentFrame.Index = 3 Then '"L"
-                Center.X = R + R * OffsetCenterY
+                Center.X = Center.X - R + R * OffsetCenterY
             End If
             ' The grab point is the middle of the arc at 0.8R from the center, so it lies inside
             ' the drawn blade.
@@ -254,9 +255,9 @@ Public Class LightShutterFrameControl
             'CalculateValuesForShutter
             If CurrentFrame.Index = 0 Then
                 ' Only the top blade gets RealPointA and RealPointB: the y of the arc's last and
-                ' first points in multiples of R, minus one, floored at 0.
-                CurrentFrame.RealPointA = (1 / R) * PrevY - 1
-                CurrentFrame.RealPointB = (1 / R) * FirstY - 1
+                ' first points in multiples of R below 2R above the middle, minus one, floored at 0.
+                CurrentFrame.RealPointA = (1 / R) * (PrevY - GetMiddlePoint().Y) + 1
+                CurrentFrame.RealPointB = (1 / R) * (FirstY - GetMiddlePoint().Y) + 1
                 If CurrentFrame.RealPointA < 0 Then CurrentFrame.RealPointA = 0
                 If CurrentFrame.RealPointB < 0 Then CurrentFrame.RealPointB = 0
             Else

@@ -16,10 +16,21 @@ Public Class HorzImageListTests
         l.DeleteSelected()
         Assert.Equal("b", l.Items.Single().Name)
         Assert.Equal(0, l.SelectedIndex)
-        l.ClearItems()
+        l.DeleteSelected()
         Assert.Empty(l.Items)
         Assert.Equal(-1, l.SelectedIndex)
         Assert.Equal(5, changes)
+        l.ClearItems()
+        Assert.Equal(6, changes)
+    End Sub
+
+    <Fact>
+    Sub ScrollbarShowsOnceTheTilesAndTheirGapsAreWiderThanTheStrip()
+        Dim l As New HorzImageList With {.Size = New Size(380, 84)}
+        For i = 1 To 5
+            l.AddItem(New HorzImageListItem With {.Name = "tile " & i})
+        Next
+        Assert.True(l.Controls.OfType(Of HScrollBar)().Single().Visible)
     End Sub
 
     <Fact>
@@ -116,6 +127,15 @@ Public Class LightShutterFrameControlTests
         Move(c, hs.X + 30, hs.Y + 10)
         Assert.Equal(0.3F, left.A, 2)
         Assert.Equal(left.A, left.B)
+    End Sub
+
+    <Fact>
+    Sub BladesSitAroundTheBeamInAWideControl()
+        Dim c As New LightShutterFrameControl With {.Size = New Size(400, 200)}
+        Paint(c)
+        Dim f = c.Frames
+        Assert.Equal(400.0F, f(1).HotSpot.X + f(3).HotSpot.X, 1)
+        Assert.Equal(200.0F, f(0).HotSpot.Y + f(2).HotSpot.Y, 1)
     End Sub
 End Class
 
