@@ -68,7 +68,8 @@ Public Class LinedTabSelector
     ''' <summary>
     ''' Lays out visible tabs left to right, each its text width plus 5, followed by ItemPadding.
     ''' Texts 40 and 60 wide with padding 10 give x 0 width 45 and x 55 width 65. Hidden items keep
-    ''' their previous rectangle. The indicator then jumps to the selected tab without animating.
+    ''' their previous rectangle. A selection past the last item is cleared. The indicator then jumps
+    ''' to the selected tab without animating.
     ''' </summary>
     Public Sub CalculateTabs()
         Dim DisplayRectangle As Rectangle = Me.DisplayRectangle
@@ -83,6 +84,7 @@ Public Class LinedTabSelector
             End If
         Next
 
+        If _SelectedIndex >= Items.Count Then _SelectedIndex = -1
         GetIndicatorForIndexPosition(_SelectedIndex, AnimatedX1, AnimatedX2)
 
         X1 = AnimatedX1

@@ -13,6 +13,7 @@ Public Class MeasureTextbox
     Private _DisplayProperty As String = ""
     Private _BindingObjects As Object()
     Private _MaxNumDigits As Integer = 3
+    Private DontChange As Boolean = False
 
     Public Sub New()
         ' Rebuilds the unit menu and redisplays whenever the global measurement system changes.
@@ -105,7 +106,7 @@ Public Class MeasureTextbox
 
     Protected Overrides Sub OnTextChanged(e As EventArgs)
         MyBase.OnTextChanged(e)
-        If AutoUpdateValues = False Then Exit Sub
+        If AutoUpdateValues = False Or DontChange Then Exit Sub
         WriteDisplayValue()
     End Sub
 
@@ -125,9 +126,11 @@ Public Class MeasureTextbox
             v &= " " & Unit
         End If
 
-        ' Changing Text raises OnTextChanged, so with AutoUpdateValues on, the formatted text is
-        ' parsed and written back to every bound object.
+        ' Changing Text raises OnTextChanged; DontChange keeps the shortened, converted text from
+        ' being written back to the bound objects.
+        DontChange = True
         Me.Text = v
+        DontChange = False
 
     End Sub
 
@@ -172,7 +175,6 @@ Public Class MeasureTextbox
                             Exit For
                         Else
                             countError = countError + 1
-                            If countError > 100 Then Exit For
                         End If
                     End If
                 End If

@@ -153,6 +153,9 @@ Public Class LinedTabSelectorTests
         Up(t, two.X + 2, 10)
         Assert.Equal({"changing -1 1 -1", "changed 1 1"}, log)
         Paint(t)
+        t.Items.Remove(t.Items(1))
+        Assert.Equal(-1, t.SelectedIndex)
+        Paint(t)
     End Sub
 End Class
 

@@ -91,6 +91,22 @@ Public Class MeasureTextboxTests
             Measurement.CurrentSystem = MeasureSystem.Metric
         End Try
     End Sub
+
+    <Fact>
+    Sub ShowingTheValuesWritesNothingBack()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim a As New Fixture(12.3456F)
+            Dim box As New MeasureTextbox With {.DisplayProperty = "Level", .Objects = {a}}
+            Assert.Equal("12,345 cm", box.Text)
+            Assert.Equal(12.3456F, a.Level)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Dim many = Enumerable.Range(0, 120).Select(Function(i) New Fixture(If(i < 110, 5, 7))).ToArray()
+        Assert.Equal("", New MeasureTextbox With {.DisplayProperty = "Level", .Objects = many}.Text)
+    End Sub
 End Class
 
 Public Class PopupColorPickerEditorTests
