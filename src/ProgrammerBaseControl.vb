@@ -288,17 +288,18 @@ Public Class ProgrammerBaseControl
             G.DrawPath(New Pen(Brush, 1.0F), btn.Path)
         End If
 
-        ' A disabled control marks each drawn button disabled, which also removes it from hover
-        ' testing.
+        ' A disabled control draws each button disabled. The button keeps its own Enabled, so it
+        ' is back once the control is enabled again.
+        Dim IsEnabled As Boolean = btn.Enabled
         If Me.Enabled = False Then
-            btn.Enabled = False
+            IsEnabled = False
         End If
 
         Dim V As Integer = 0
         ' Text moves left by the arrow size so that text and arrow stay centred together.
         If btn.DropDown Then V = Me.DropDownIconSize - 2
         G.DrawString(btn.Text, Me.ButtonFont, Brushes.Black, New Rectangle(btn.ClientRect.X - V, btn.ClientRect.Y - 1, btn.ClientRect.Width, btn.ClientRect.Height), Me.ButtonTextFormat)
-        G.DrawString(btn.Text, Me.ButtonFont, If(btn.Enabled, SystemBrushes.ControlText, SystemBrushes.InactiveCaptionText), New Rectangle(btn.ClientRect.X - V, btn.ClientRect.Y, btn.ClientRect.Width, btn.ClientRect.Height), Me.ButtonTextFormat)
+        G.DrawString(btn.Text, Me.ButtonFont, If(IsEnabled, SystemBrushes.ControlText, SystemBrushes.InactiveCaptionText), New Rectangle(btn.ClientRect.X - V, btn.ClientRect.Y, btn.ClientRect.Width, btn.ClientRect.Height), Me.ButtonTextFormat)
         G.DrawLine(New Pen(SystemBrushes.ControlDark), btn.ClientRect.Right, btn.ClientRect.Top, btn.ClientRect.Right, btn.ClientRect.Bottom)
 
         If btn.DropDown Then
@@ -368,10 +369,9 @@ Public Class ProgrammerBaseControl
             ' The last button needs no space kept for More, since no button can overflow after it.
             If i = Buttons.Count - 1 Then Fan = 0
 
-            ' The fit test uses the width stored by the previous layout pass, because the new
-            ' width is only measured further down. Fan keeps 50 px free for a More button behind
-            ' this one.
-            If (X + btn.ClientRect.Width + Fan) > Me.FooterRect.Right Then
+            ' The fit test measures the button's width as it is set further down. Fan keeps 50 px
+            ' free for a More button behind this one.
+            If (X + TextRenderer.MeasureText(btn.Text, Me.ButtonFont).Width + 10 + If(btn.DropDown, Me.DropDownIconSize, 0) + Fan) > Me.FooterRect.Right Then
                 Me.MoreButton = New TProgrammerFaderButton("More")
                 Me.MoreButton.DropDown = True
                 HasMore = True
@@ -462,10 +462,11 @@ Public Class ProgrammerBaseControl
         MyBase.OnMouseMove(e)
         Dim LastOverButton As TProgrammerFaderButton = Me.MouseOverButton
         Me.MouseOverButton = Nothing
-        ' Hover is tested only inside the footer. More is tested last, so it wins over a stale
-        ' rectangle, and unlike the other buttons its Enabled is not checked.
+        ' Hover is tested only inside the footer, and only on the buttons drawn there: those in
+        ' the More menu keep a stale rectangle. More is tested last, and unlike the other buttons
+        ' its Enabled is not checked.
         If Me.MouseOverRect(e.X, e.Y, Me.FooterRect) Then
-            For i As Integer = 0 To Me.Buttons.Count - 1
+            For i As Integer = 0 To Me.MaxVisibleButtons - 1
                 If Me.MouseOverRect(e.X, e.Y, Me.Buttons(i).ClientRect) And Me.Buttons(i).Enabled Then
                     Me.MouseOverButton = Me.Buttons(i)
                     Exit For

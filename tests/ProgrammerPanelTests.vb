@@ -28,7 +28,6 @@ Public Class ProgrammerBaseControlTests
             p.Buttons.Add(New TProgrammerFaderButton(n) With {.Enabled = True})
         Next
         p.UpdateButtons()
-        p.UpdateButtons()
         Return p
     End Function
 
@@ -62,10 +61,28 @@ Public Class ProgrammerBaseControlTests
         Dim hidden = menu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToList()
         Assert.Contains("Fourth", hidden)
         Assert.DoesNotContain("First", hidden)
+        Dim more = CType(GetType(ProgrammerBaseControl).GetField("MoreButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p), TProgrammerFaderButton)
+        Assert.True(more.ClientRect.Right < p.Width)
         menu.Items(menu.Items.Count - 1).PerformClick()
         Assert.True(p.Buttons(3).Checked)
         Assert.Equal({"button Fourth"}, p.Log)
         Paint(p)
+    End Sub
+
+    <Fact>
+    Sub DisablingKeepsTheButtonsAndHiddenButtonsTakeNoClicks()
+        Dim p = Panel(400, "First", "Second", "Third", "Fourth")
+        p.Enabled = False
+        Paint(p)
+        p.Enabled = True
+        Assert.True(p.Buttons.All(Function(b) b.Enabled))
+        Dim stale = p.Buttons(3).ClientRect
+        p.Width = stale.Right - 10
+        Dim more = CType(GetType(ProgrammerBaseControl).GetField("MoreButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p), TProgrammerFaderButton)
+        Dim pt As New Point(stale.Right - 13, stale.Y + 3)
+        Assert.False(more.ClientRect.Contains(pt))
+        ClickAt(p, pt)
+        Assert.Empty(p.Log)
     End Sub
 
     <Fact>
@@ -220,7 +237,6 @@ Public Class ProgrammerPanTiltControlTests
         For Each b In c.Buttons
             b.Enabled = True
         Next
-        c.UpdateButtons()
         c.UpdateButtons()
         Dim r = c.Buttons(0).ClientRect
         ProgrammerBaseControlTests.ClickAt(c, New Point(r.X + 3, r.Y + 3))
