@@ -41,7 +41,7 @@ Public Class ctlColorPicker
     Private _ValuePosition As Single = 0.0F
     ''' <summary>
     ''' Out-of-range input is clamped, and PickColor is always raised. The colour comes from the
-    ''' canvas as last painted.
+    ''' canvas as last drawn.
     ''' </summary>
     Public Sub SetFaderValue(v As Single)
         If v < 0.0F Then
@@ -76,10 +76,11 @@ Public Class ctlColorPicker
     End Property
 
     Public Sub InitDefaults()
-        ' Acts only in Brightnes mode, moving the fraction to the white end without raising
-        ' PickColor.
+        ' Acts only in Brightnes mode, moving the fraction and the marker to the white end without
+        ' raising PickColor.
         If Not ColorPickerMode = ColorPickerModes.Brightnes Then Exit Sub
         _ValuePosition = 1
+        MousePos = ((_canvas.Width - 10) * _ValuePosition) + 5
         UpdateBackBuffer()
         UpdateGradient()
         Invalidate()
@@ -155,7 +156,8 @@ Public Class ctlColorPicker
                                            Color.White,
                                            Color.White, 90.0F)
         _lgbFade.InterpolationColors = colorBlend2
-
+        ' The canvas is drawn at once, so a colour picked before the next paint is already there.
+        _graphicsBuffer.FillRectangle(_lgbSpectrum, ClientRectangle)
 
     End Sub
 
@@ -226,8 +228,8 @@ Public Class ctlColorPicker
             _ValuePosition = 1.0F / (_canvas.Width - 10) * (newX - 5)
 
             Invalidate()
-            ' Invalidate only queues a repaint, so the event reads the canvas as it currently
-            ' stands.
+            ' Invalidate only queues a repaint; the canvas already holds the gradient the event
+            ' reads.
             Raise_Event()
         End If
     End Sub

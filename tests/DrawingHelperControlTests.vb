@@ -256,6 +256,20 @@ Public Class CtlColorPickerTests
         Assert.Equal(0.5, hue, 1)
         Assert.Equal(picked.Single(), c.PickedColor)
     End Sub
+
+    <Fact>
+    Sub ModeChangesPickFromTheNewStripAtOnce()
+        Dim c As New ctlColorPicker With {.Size = New Size(210, 20), .BaseColor = Color.Blue}
+        Paint(c)
+        c.ColorPickerMode = ctlColorPicker.ColorPickerModes.BaseColor
+        c.SetFaderValue(0)
+        Assert.Equal(255, c.PickedColor.A)
+        Assert.True(c.PickedColor.B > c.PickedColor.R)
+        c.ColorPickerMode = ctlColorPicker.ColorPickerModes.Brightnes
+        c.InitDefaults()
+        Paint(c)
+        Assert.True(c.PickedColor.GetBrightness() > 0.9)
+    End Sub
 End Class
 
 Public Class PopupColorPickerTests
