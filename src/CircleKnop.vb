@@ -185,6 +185,7 @@ Public Class CircleKnop
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Dim oldangle = Angle
             Me.Angle = Me.GetAngle(e.Location)

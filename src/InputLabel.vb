@@ -612,6 +612,7 @@ Public Class InputLabel
         ' IncrementLarge.
         If (e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right) And AllowChangeValueMouseUpDown Then
             Dim MyD = e.Location - MemPoint
+            Dim OldValue = _Value
             If MyD.Y < -3 Then
                 MemPoint = e.Location
                 If e.Button = Windows.Forms.MouseButtons.Left Then _Value += Me.Increment
@@ -628,8 +629,9 @@ Public Class InputLabel
             ' This is raised on every move while the left or right button is held, even when no
             ' step was taken. The value is already clamped here.
             RaiseEvent AfterChangeValue(Me)
-            ' This flag makes MouseUp raise AfterValueWasChanged once per drag, not once per step.
-            ValueWasMoved = True
+            ' This flag makes MouseUp raise AfterValueWasChanged once per drag that changed the
+            ' value, not once per step.
+            If _Value <> OldValue Then ValueWasMoved = True
             Invalidate()
 
             Indeterminate = False
@@ -700,6 +702,8 @@ Public Class InputLabel
                 Indeterminate = False
             End If
         ElseIf e.KeyCode = Keys.Escape Then
+            ' Emptied first, so the LostFocus that hiding the box raises commits nothing.
+            Me.TextBox1.Text = ""
             Me.TextBox1.Visible = False
 
             ' Escape is marked handled and suppressed like Enter.

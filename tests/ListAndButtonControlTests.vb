@@ -164,13 +164,16 @@ Public Class CircleKnopTests
     Sub PressAndDragSetTheAngleFromThePointer()
         Dim k As New CircleKnop With {.Size = New Size(100, 100)}
         Dim angles As New List(Of Single)
+        Dim ups = 0
         AddHandler k.OnAngleChanged, Sub(s, a) angles.Add(a)
+        AddHandler k.MouseUp, Sub(s, e) ups += 1
         Down(k, 90, 50)
         Assert.Equal(90.0F, k.Angle, 2)
         Move(k, 50, 90)
         Assert.Equal(180.0F, k.Angle, 2)
         Move(k, 50, 10, MouseButtons.None)
         Up(k, 50, 10)
+        Assert.Equal(1, ups)
         Assert.Equal(0.0F, k.Angle, 2)
         Assert.Equal({90.0F, 180.0F, 0.0F}, angles.Select(Function(a) CSng(Math.Round(a))))
         Paint(k)

@@ -46,6 +46,15 @@ Public Class InputLabelTests
         Assert.Equal(28.0, l.Value)
         Assert.Equal(1, changed)
         Assert.False(box.Visible)
+
+        Dim form = ShownIn(l)
+        Fire(l, "OnMouseDoubleClick", Mouse(5, 5, clicks:=2))
+        PumpUntil(Function() box.Focused)
+        box.Text = "40"
+        Fire(box, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+        PumpUntil(Function() Not box.Focused)
+        form.Close()
+        Assert.Equal(28.0, l.Value)
     End Sub
 
     <Fact>
