@@ -526,8 +526,8 @@ Public Class InputLabel
             Myp.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
             Dim PXStart As Single = 0
             If _ValAlignment = Windows.Forms.HorizontalAlignment.Left Then PXStart = 0
-            If _ValAlignment = Windows.Forms.HorizontalAlignment.Right Then PXStart = Width - sizes2.Width
-            If _ValAlignment = Windows.Forms.HorizontalAlignment.Center Then PXStart = (Width / 2) - (sizes2.Width / 2)
+            If _ValAlignment = Windows.Forms.HorizontalAlignment.Right Then PXStart = r.Width - sizes2.Width
+            If _ValAlignment = Windows.Forms.HorizontalAlignment.Center Then PXStart = (r.Width / 2) - (sizes2.Width / 2)
             PXStart += r.X
             ' The dotted line is drawn 2 px above the bottom edge, as wide as the drawn value
             ' text.

@@ -264,7 +264,13 @@ Public Class MultiValueFader
                             _LowestValue = val
                         End If
 
+                    Else
+                        _MemoValue.Add(0)
                     End If
+                Else
+                    ' An object that cannot be read keeps its place with an entry that is not
+                    ' written back.
+                    _MemoValue.Add(0)
                 End If
             Next
 
@@ -478,7 +484,7 @@ Public Class MultiValueFader
             If newValue > _Max Then newValue = _Max
 
             Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
-            If Prop IsNot Nothing Then
+            If Prop IsNot Nothing AndAlso Prop.PropertyType.IsValueType Then
 
                 Prop.SetValue([Object], newValue)
 

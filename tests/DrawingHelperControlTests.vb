@@ -94,6 +94,12 @@ Public Class MultiValueFaderTests
         Up(f, 10, 150, MouseButtons.Right)
         Assert.Equal(objs(0).Level, objs(1).Level)
         Assert.InRange(objs(0).Level, 0.1F, 0.4F)
+
+        Dim mixed As New Fixture(0.2F)
+        f.Objects = {New Object, mixed}
+        Down(f, 10, 100)
+        Move(f, 10, 80)
+        Assert.True(mixed.Level > 0.2F)
     End Sub
 
     <Fact>
