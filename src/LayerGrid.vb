@@ -275,7 +275,8 @@ Public Class LayerGrid
     End Sub
 
     Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
-        If DGV1.SelectedCells.Count > 0 Then
+        ' -1, left when the last layer was deleted, selects no layer to delete.
+        If DGV1.SelectedCells.Count > 0 And SelectedLayerIndex > -1 Then
 
             Dim index As Integer = SelectedLayerIndex
             Dim HasDeleted As Boolean = False

@@ -99,6 +99,23 @@ Public Class LayerGridTests
         Assert.Equal(2, grid.Rows.Count)
         Assert.Equal("index 1", log.Last())
     End Sub
+
+    <Fact>
+    Sub DeleteAfterTheLastLayerWentRemovesNothing()
+        Dim g As New LayerGrid
+        g.LayerAdd("Only", False, Color.Red, True)
+        Dim grid = Child(Of DataGridView)(g, "DGV1")
+        Dim strip = Child(Of ToolStrip)(g, "ToolStrip1")
+        AddHandler g.LayerDelete, Sub(s As Object, i As Integer, ByRef deleted As Boolean) deleted = True
+        grid.CurrentCell = grid.Rows(0).Cells(1)
+        strip.Items(1).PerformClick()
+        Assert.Equal(-1, g.SelectedLayerIndex)
+        g.LayerAdd("A", False, Color.Red, True)
+        g.LayerAdd("B", False, Color.Red, True)
+        grid.CurrentCell = grid.Rows(1).Cells(1)
+        strip.Items(1).PerformClick()
+        Assert.Equal(2, grid.Rows.Count)
+    End Sub
 End Class
 
 Public Class LightShutterFrameControlTests
