@@ -90,9 +90,12 @@ Public Class PanTiltPicker
     Private MemPoint As PointF
     Private StartPoint As PointF
     Property DeltaMode As Boolean = False
+    Private CursorHidden As Boolean = False
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
-        ' Cursor.Hide and Cursor.Show are counted, so every down must be matched by an up.
-        Cursor.Hide()
+        ' Cursor.Hide and Cursor.Show are counted, so the one hide is matched by one show: on the
+        ' up, or when the capture is lost and no up comes.
+        If Not CursorHidden Then Cursor.Hide()
+        CursorHidden = True
 
         MyBase.OnMouseDown(e)
         MemPoint = e.Location
@@ -178,8 +181,15 @@ Public Class PanTiltPicker
         End If
     End Sub
 
+    Protected Overrides Sub OnMouseCaptureChanged(e As EventArgs)
+        MyBase.OnMouseCaptureChanged(e)
+        If CursorHidden Then Cursor.Show()
+        CursorHidden = False
+    End Sub
+
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
-        Cursor.Show()
+        If CursorHidden Then Cursor.Show()
+        CursorHidden = False
         MyBase.OnMouseUp(e)
         ' Reports the raw release position, not the scaled position accumulated during the drag.
         Dim px As Single = (1.0F / (Me.Width - 1) * e.X)

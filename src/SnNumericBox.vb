@@ -56,13 +56,17 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
 
     Public Overloads Property Value() As Double
         Get
-            Return CDbl(MyBase.Value)
+            ' Centimetres. A step by button, wheel or drag redisplays through Text, which converts
+            ' it back.
+            Return _InternalValue
         End Get
         Set(value As Double)
             ' Stores centimetres and shows them converted. For Unit Inch, 25.4 gives 10.
             _InternalValue = value
             ConvertToDisplay()
             MyBase.Value = CDec(_DisplayValue)
+            ' Redisplaying converted the rounded text back, so the exact centimetres are kept.
+            _InternalValue = value
         End Set
     End Property
 
@@ -222,15 +226,19 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
         MDown = True
     End Sub
 
-    Private Sub NumbericUpDownFormated_MouseUp(sender As Object, e As MouseEventArgs) Handles MyBase.MouseUp
-        Windows.Forms.Cursor.Show()
+    ''' <summary>
+    ''' Also ends the drag when the capture is lost and no mouse up comes.
+    ''' </summary>
+    Private Sub NumbericUpDownFormated_MouseUp(sender As Object, e As EventArgs) Handles MyBase.MouseUp, MyBase.MouseCaptureChanged
+        If MDown Then Windows.Forms.Cursor.Show()
         MDown = False
     End Sub
 
     Private Sub NumbericUpDownMove(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseMove
         Dim P As Point
 
-        If MDown Then
+        ' ReadOnly blocks dragging, as it does the buttons.
+        If MDown And Not Me.ReadOnly Then
             P = Me.PointToClient(Control.MousePosition)
             ' Dragging less than 5 px from the press point does nothing. Moving up steps the value
             ' up.
@@ -251,14 +259,16 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
             ' without leaving the control.
             If Math.Abs(P.Y - MDownPoint.Y) > 50 Then
                 Windows.Forms.Cursor.Position = Me.PointToScreen(MDownPoint)
+                MLastP = MDownPoint
             End If
         End If
     End Sub
 
     ''' <summary>
-    ''' The base wheel handling is not called, so only this stepping applies.
+    ''' The base wheel handling is not called, so only this stepping applies. ReadOnly blocks it.
     ''' </summary>
     Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+        If Me.ReadOnly Then Exit Sub
 
         If e.Delta > 0 Then
             ' Rounding to DecimalPlaces first keeps Single rounding noise from deciding the bound

@@ -318,8 +318,13 @@ Public Class SnNumericBoxTests
         Dim b As New SnNumericBox With {.Unit = SnNumericBox.Units.Inch, .DecimalPlaces = 2, .Maximum = 1000}
         b.Value = 25.4
         Assert.Equal("10 """, b.Text)
+        Assert.Equal(25.4, b.Value, 6)
+        b.Value = 1
+        Assert.Equal(1.0, b.Value, 6)
+        b.Value = 25.4
         b.Text = "20"
         Assert.Equal("20 """, b.Text)
+        Assert.Equal(50.8, b.Value, 6)
         b.Text = "5 """
         Assert.Equal("5 """, b.Text)
         b.Text = "abc"
@@ -346,8 +351,27 @@ Public Class SnNumericBoxTests
         Move(b, 5, 20)
         Cursor.Show()
         Up(b, 5, 20)
-        form.Close()
         Assert.Equal(0.2D, Math.Round(CDec(b.Value), 1))
+
+        b.Maximum = 10
+        b.MoveIncrement = 1
+        b.Value = 5
+        Down(b, 5, 5)
+        For Each y In {60, 12}
+            Cursor.Position = b.PointToScreen(New Point(5, y))
+            Move(b, 5, y)
+        Next
+        Up(b, 5, 12)
+        Assert.Equal(3.0, b.Value, 3)
+
+        b.ReadOnly = True
+        Fire(b, "OnMouseWheel", Mouse(0, 0, MouseButtons.None, delta:=120))
+        Down(b, 5, 5)
+        Cursor.Position = b.PointToScreen(New Point(5, 20))
+        Move(b, 5, 20)
+        Up(b, 5, 20)
+        form.Close()
+        Assert.Equal(3.0, b.Value, 3)
     End Sub
 End Class
 
