@@ -19,6 +19,7 @@ Public Class AlphaImgButton
         End Get
         Set(ByVal value As Image)
             _Image = value
+            Invalidate()
         End Set
     End Property
 
@@ -86,7 +87,7 @@ Public Class AlphaImgButton
             New Single() {0, 0, 0.5 + ColorScale_B, 0, 0},
             New Single() {0, 0, 0, 1, 0},
             New Single() {-0.5, -0.5, -0.5, 0, 1}})
-            Dim attributes As New ImageAttributes
+            Using attributes As New ImageAttributes
 
             ' The matrix is applied only while hovering or pressed, so the idle image is drawn
             ' untinted.
@@ -94,6 +95,7 @@ Public Class AlphaImgButton
 
             ' The whole image is stretched to fill the client area.
             G.DrawImage(Image, ClientRectangle, 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel, attributes)
+            End Using
         End If
     End Sub
 End Class

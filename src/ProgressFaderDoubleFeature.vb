@@ -434,7 +434,7 @@ Partial Public Class ProgressFaderDoubleFeature
         ' The offset is applied to the committed values, so the result is absolute from the
         ' mouse-down point. Between drags shift both ends. Each end is clamped separately, so at
         ' an edge the band shrinks: 0.4–0.6 moved by +0.5 becomes 0.9–1.
-        Dim delta As Single = pDelta.X / Me.Width
+        Dim delta As Single = pDelta.X / rc_Fader.Width
 
         For Each wVar As ProgressFaderValueItem In _lstValues
             If mouseInPoint = MouseInPoints.MinPoint Or mouseInPoint = MouseInPoints.Between Then wVar.valueNewMin = MinMax(wVar.valueMin + delta)

@@ -7,7 +7,17 @@ Imports Globals
 ''' </summary>
 Public Class ShadowBox
 
-    Property CornerRadius As Integer = 4
+    Private _CornerRadius As Integer = 4
+    Property CornerRadius As Integer
+        Get
+            Return _CornerRadius
+        End Get
+        Set(value As Integer)
+            _CornerRadius = value
+            CreateOutLinePath()
+            Invalidate()
+        End Set
+    End Property
 
     Private OutlinePath As Drawing2D.GraphicsPath
 

@@ -127,9 +127,9 @@ Public Class VerticalEndlesMultiValueFader
                 End If
 
                 GridOffset += Delta
-                ' 23 + 3 = 26 wraps to 2.
-                If GridOffset > GridStep Then GridOffset -= GridStep
-                If GridOffset < 0 Then GridOffset = GridOffset + GridStep
+                ' 23 + 3 = 26 wraps to 2, and 23 + 51 = 74 wraps to 2 as well.
+                If GridOffset > GridStep Then GridOffset = GridOffset Mod GridStep
+                If GridOffset < 0 Then GridOffset = GridOffset Mod GridStep + GridStep
                 vDelta = Delta
                 ' Dragging 59 px up on a 236 px control reports +0.25.
                 vq = vDelta * -1 / Me.Height

@@ -176,19 +176,20 @@ Public Class ProgressFaderDoubleFeatureTests
         Dim f As New ProgressFaderDoubleFeature With {.Size = New Size(220, 30)}
         Paint(f)
         Dim rcMin = CType(GetType(ProgressFaderDoubleFeature).GetField("rc_Min", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Rectangle)
+        Dim tenth = CType(GetType(ProgressFaderDoubleFeature).GetField("rc_Fader", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Rectangle).Width / 10
         Dim x0 = rcMin.X + rcMin.Width \ 2
         Down(f, x0, 15)
-        Move(f, x0 - 22, 15)
+        Move(f, CInt(x0 - tenth), 15)
         Assert.Equal(0.3F, f.DisplayLeftValue, 2)
         Assert.Equal(0.6F, f.DisplayRightValue, 2)
-        Up(f, x0 - 22, 15)
+        Up(f, CInt(x0 - tenth), 15)
         Assert.Equal(0.3F, f.Values()(0).valueMin, 2)
 
         Paint(f)
         Dim mid = CInt(f.Width * 0.45)
         Down(f, mid, 15)
-        Move(f, mid + 44, 15)
-        Up(f, mid + 44, 15)
+        Move(f, CInt(mid + 2 * tenth), 15)
+        Up(f, CInt(mid + 2 * tenth), 15)
         Assert.Equal(0.5F, f.DisplayLeftValue, 2)
         Assert.Equal(0.8F, f.DisplayRightValue, 2)
     End Sub
