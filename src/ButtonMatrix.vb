@@ -189,6 +189,7 @@ Imports System.Drawing.Drawing2D
         Else
             Dim path As GraphicsPath = Me.RoundedRectangle(rect, 8)
             g.FillPath(br, path)
+            path.Dispose()
         End If
 
         If btn.Checked Then
@@ -212,7 +213,9 @@ Imports System.Drawing.Drawing2D
             Else
                 rect2 = New Rectangle(rect.X + (rect.Width / 2) - (_IconSize / 2), 4 + rect.Y + (rect.Height / 2) - (_IconSize / 2), _IconSize, _IconSize)
             End If
-            g.FillRectangle(New SolidBrush(Item.PaletteColor), rect2)
+            Using palette As New SolidBrush(Item.PaletteColor)
+                g.FillRectangle(palette, rect2)
+            End Using
         End If
 
         If btn.Text <> "" Then
@@ -243,6 +246,8 @@ Imports System.Drawing.Drawing2D
             Dim path As GraphicsPath = Me.RoundedRectangle(rect, 8)
             Dim greybrush As SolidBrush = New SolidBrush(Color.FromArgb(200, 25, 25, 25))
             g.FillPath(greybrush, path)
+            greybrush.Dispose()
+            path.Dispose()
         End If
 
         If Me.DrawColorCorner Then
@@ -251,11 +256,15 @@ Imports System.Drawing.Drawing2D
             pts.Add(New PointF(rect.Right - 10, rect.Top + 2))
             pts.Add(New PointF(rect.Right - 2, rect.Top + 2))
             pts.Add(New PointF(rect.Right - 2, rect.Top + 10))
-            g.FillPolygon(New SolidBrush(Me.CornerColor), pts.ToArray)
+            Using corner As New SolidBrush(Me.CornerColor)
+                g.FillPolygon(corner, pts.ToArray)
+            End Using
 
         End If
 
         g.DrawRectangle(SystemPens.ControlDark, rect)
+        br.Dispose()
+        sf.Dispose()
 
     End Sub
 

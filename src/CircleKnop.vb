@@ -110,10 +110,14 @@ Public Class CircleKnop
         Dim circleRect As Rectangle = GetCircleRect()
         Dim g As Graphics = e.Graphics
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-        g.FillRectangle(New SolidBrush(Me.BackColor), Me.ClientRectangle)
+        Using br As New SolidBrush(Me.BackColor)
+            g.FillRectangle(br, Me.ClientRectangle)
+        End Using
         If BackgroundImage Is Nothing Then
             ' Draw the circle
-            g.DrawEllipse(New Pen(LineColor, 2), circleRect)
+            Using pen As New Pen(LineColor, 2)
+                g.DrawEllipse(pen, circleRect)
+            End Using
         Else
             ' A background image is stretched over the whole control and replaces the drawn
             ' circle.
@@ -125,7 +129,9 @@ Public Class CircleKnop
         ' Draw the angle line
         Dim center As New Point(CInt(circleRect.X + circleRect.Width / 2.0), CInt(circleRect.Y + circleRect.Height / 2.0))
         Dim [to] As New Point(CInt(knopRect.X + knopRect.Width / 2.0), CInt(knopRect.Y + knopRect.Height / 2.0))
-        g.DrawLine(New Pen(LineColor, 3), center, [to])
+        Using pen As New Pen(LineColor, 3)
+            g.DrawLine(pen, center, [to])
+        End Using
 
         ' Draw the knop
         If KnopImage IsNot Nothing Then

@@ -88,6 +88,7 @@ Public Class CollapsePanel
     Private Sub OnHeaderPaint(sender As Object, e As PaintEventArgs)
         Dim br As New Drawing2D.LinearGradientBrush(New PointF(0, 0), New PointF(0, Header.Height), HeaderColorUp, HeaderColorDown)
         e.Graphics.FillRectangle(br, Header.ClientRectangle)
+        br.Dispose()
         Dim tmpc As Color = HeaderFontColor
         Dim bj As Integer = 50
         If Not MouseOverHeader Then

@@ -180,7 +180,9 @@ Public Class GroupedListBox
 
         Dim rect As Rectangle = ClientRectangle
 
-        g.FillRectangle(New SolidBrush(BackColor), rect)
+        Using br As New SolidBrush(BackColor)
+            g.FillRectangle(br, rect)
+        End Using
 
 
         Dim totalWidth = rect.Width
@@ -270,9 +272,10 @@ Public Class GroupedListBox
                     Case False
                         g.DrawString(item.SubText, SubTextFont, SystemBrushes.ControlText, rectSubText)
                     Case True
-                        Dim sf As New StringFormat
-                        sf.Trimming = StringTrimming.EllipsisPath
-                        g.DrawString(item.SubText, SubTextFont, SystemBrushes.ControlText, rectSubText, sf)
+                        Using sf As New StringFormat
+                            sf.Trimming = StringTrimming.EllipsisPath
+                            g.DrawString(item.SubText, SubTextFont, SystemBrushes.ControlText, rectSubText, sf)
+                        End Using
                 End Select
 
 

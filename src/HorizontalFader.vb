@@ -141,7 +141,9 @@ Imports System.Drawing.Drawing2D
                                 (CDbl(DisplayRectangle.Height) / 2.0! - RulerHeight / 2.0!),
                                 CSng(DisplayRectangle.Width),
                                 CSng(RulerHeight))
-        g.FillRectangle(New SolidBrush(SystemColors.ControlDarkDark), r)
+        Using br As New SolidBrush(SystemColors.ControlDarkDark)
+            g.FillRectangle(br, r)
+        End Using
     End Sub
 
     Private Sub PaintVerticaltext(ByVal g As Graphics)
@@ -150,7 +152,9 @@ Imports System.Drawing.Drawing2D
         Dim pos As Single
         ' Centres the text horizontally along the top edge.
         pos = Width / 2.0! - sizef.Width / 2.0!
-        g.DrawString(_Text, Font, New SolidBrush(ForeColor), pos, 0)
+        Using br As New SolidBrush(ForeColor)
+            g.DrawString(_Text, Font, br, pos, 0)
+        End Using
     End Sub
 
     Private Sub PaintImageKnob(ByVal g As Graphics)

@@ -203,7 +203,9 @@ Public Class HorzImageList
                 Dim c As Color = Me.ForeColor
                 ' Black caption text for contrast on the highlight colour.
                 If SelectedIndex = i Then c = Color.Black
-                g.DrawString(item.Name, Me.Font, New System.Drawing.SolidBrush(c), r3, sf)
+                Using br As New System.Drawing.SolidBrush(c)
+                    g.DrawString(item.Name, Me.Font, br, r3, sf)
+                End Using
                 x += r.Width + Border
             Next
 

@@ -514,7 +514,9 @@ Public Class InputLabel
 
 
         '##### Draw Background color
-        e.Graphics.FillRectangle(New System.Drawing.SolidBrush(Me.ValueBackgroundColor), r)
+        Using br As New System.Drawing.SolidBrush(Me.ValueBackgroundColor)
+            e.Graphics.FillRectangle(br, r)
+        End Using
 
         e.Graphics.DrawString(DrawValue, _ValueFont, SB, r, sf)
         SB.Dispose()
@@ -532,6 +534,7 @@ Public Class InputLabel
             ' The dotted line is drawn 2 px above the bottom edge, as wide as the drawn value
             ' text.
             e.Graphics.DrawLine(Myp, PXStart, Height - 2, PXStart + sizes2.Width, Height - 2)
+            Myp.Dispose()
         End If
 
     End Sub

@@ -134,16 +134,17 @@ Public Class LayerGrid
                         LD.Locked = Not LD.Locked
                         RaiseEvent LayerChangeLocked(Me, i, LD.Locked)
                     Case 3
-                        Dim CD As New ColorDialog
-                        CD.Color = LD.Color
-                        If CD.ShowDialog(Me) = DialogResult.OK Then
-                            LD.Color = CD.Color
-                            RaiseEvent LayerChangeColor(Me, i, LD.Color)
-                        Else
-                            ' Leaving here on Cancel skips the write-back and repaint, so the
-                            ' layer keeps its colour and no event is raised.
-                            Exit Sub 'User abort
-                        End If
+                        Using CD As New ColorDialog
+                            CD.Color = LD.Color
+                            If CD.ShowDialog(Me) = DialogResult.OK Then
+                                LD.Color = CD.Color
+                                RaiseEvent LayerChangeColor(Me, i, LD.Color)
+                            Else
+                                ' Leaving here on Cancel skips the write-back and repaint, so the
+                                ' layer keeps its colour and no event is raised.
+                                Exit Sub 'User abort
+                            End If
+                        End Using
                     Case Else
                         'Name changed
                 End Select
@@ -204,7 +205,9 @@ Public Class LayerGrid
                 Case 3
                     e.Graphics.DrawImage(imgCol, RectIcon)
                 Case 4
-                    e.Graphics.DrawString("Layer name", e.CellStyle.Font, New SolidBrush(Color.FromArgb(0, 170, 250)), e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
+                    Using br As New SolidBrush(Color.FromArgb(0, 170, 250))
+                        e.Graphics.DrawString("Layer name", e.CellStyle.Font, br, e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
+                    End Using
             End Select
 
             e.Handled = True
@@ -243,10 +246,14 @@ Public Class LayerGrid
                         End If
                         e.Handled = True
                     Case 3
-                        e.Graphics.FillRectangle(New SolidBrush(LD.Color), RectIconIn)
+                        Using br As New SolidBrush(LD.Color)
+                            e.Graphics.FillRectangle(br, RectIconIn)
+                        End Using
                         e.Handled = True
                     Case 4
-                        e.Graphics.DrawString(LD.Name, e.CellStyle.Font, New SolidBrush(Color.FromArgb(0, 170, 250)), e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
+                        Using br As New SolidBrush(Color.FromArgb(0, 170, 250))
+                            e.Graphics.DrawString(LD.Name, e.CellStyle.Font, br, e.CellBounds.X + 2, e.CellBounds.Y + 5, StringFormat.GenericDefault)
+                        End Using
                         e.Handled = True
                 End Select
 

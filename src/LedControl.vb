@@ -45,7 +45,9 @@ Public Class LedControl
             End If
             ' One pixel less than the client size keeps the outline inside the control.
             e.Graphics.FillEllipse(brush, 0, 0, ClientRectangle.Width - 1, ClientRectangle.Height - 1)
-            e.Graphics.DrawEllipse(New Pen(ColorBorder), 0, 0, ClientRectangle.Width - 1, ClientRectangle.Height - 1)
+            Using pen As New Pen(ColorBorder)
+                e.Graphics.DrawEllipse(pen, 0, 0, ClientRectangle.Width - 1, ClientRectangle.Height - 1)
+            End Using
             brush.Dispose()
             brush = Nothing
         End If

@@ -166,6 +166,8 @@ Public Class LightShutterFrameControl
             Dim Rect As New RectangleF(c.X - R, c.Y - R, 2 * R, 2 * R)
             g.FillEllipse(BrushBeam, Rect)
             g.DrawEllipse(PenBorder, Rect)
+            BrushBeam.Dispose()
+            PenBorder.Dispose()
         End Sub
 
         Private Sub DrawFrames(ByVal g As Graphics)
@@ -247,8 +249,11 @@ Public Class LightShutterFrameControl
                 PrevY = Y
             Next
             Pathy.AddLine(PrevX, PrevY, FirstX, FirstY)
-            g.FillPath(New SolidBrush(Color.FromArgb(255, SystemColors.ControlLight)), Pathy)
+            Using br As New SolidBrush(Color.FromArgb(255, SystemColors.ControlLight))
+                g.FillPath(br, Pathy)
+            End Using
             g.DrawPath(Pens.Black, Pathy)
+            Pathy.Dispose()
             ' The 10 pixel dot matches the ±5 pixel square used for hit testing in OnMouseMove.
             g.FillEllipse(SystemBrushes.Highlight, HotSpotX - 5, HotSpotY - 5, 10, 10)
 

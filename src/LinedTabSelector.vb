@@ -175,7 +175,9 @@ Public Class LinedTabSelector
         Dim g As Graphics = e.Graphics
         Dim rect As Rectangle = Me.DisplayRectangle
 
-        g.FillRectangle(New SolidBrush(Me.BackColor), DisplayRectangle)
+        Using br As New SolidBrush(Me.BackColor)
+            g.FillRectangle(br, DisplayRectangle)
+        End Using
 
         Dim Brush As New SolidBrush(Me.ForeColor)
         Dim BrushSelected As New SolidBrush(SystemColors.Highlight)
@@ -196,7 +198,10 @@ Public Class LinedTabSelector
             ' The indicator is 2 pixels thick, 3 pixels above the bottom edge.
             Dim CurrentY As Integer = rect.Bottom - 3
             g.DrawLine(Pen, X1, CurrentY, X2, CurrentY)
+            Pen.Dispose()
         End If
+        Brush.Dispose()
+        BrushSelected.Dispose()
     End Sub
 
 #End Region

@@ -162,6 +162,7 @@ Partial Public Class PalettenControl
         Dim SolidBrush1 As New System.Drawing.SolidBrush(System.Drawing.SystemColors.ControlDark)
         e.Graphics.FillRectangle(SolidBrush1, Bounds)
         Globals.GDIHelper.GDITools.DrawInnerDropShadow(Color.FromArgb(128, 10, 10, 10), 5, Bounds, e.Graphics, Nothing)
+        SolidBrush1.Dispose()
     End Sub
 
 End Class

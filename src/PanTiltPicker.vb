@@ -41,9 +41,12 @@ Public Class PanTiltPicker
         p1.CloseFigure()
         p1.AddLine(New Point(pt.X, pt.Y - Size), New Point(pt.X, pt.Y + Size))
         ' A wide translucent stroke under the 1-pixel stroke gives the crosshair a halo.
-        g.DrawPath(New Pen(New SolidBrush(Color.FromArgb(60, SystemColors.Highlight)), 3), p1)
+        Using br As New SolidBrush(Color.FromArgb(60, SystemColors.Highlight)), pen As New Pen(br, 3)
+            g.DrawPath(pen, p1)
+        End Using
 
         g.DrawPath(SystemPens.Highlight, p1)
+        p1.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -82,6 +85,8 @@ Public Class PanTiltPicker
         For Each p3 As PointF In Points
             DrawPoint(G, p3, R)
         Next
+        p1.Dispose()
+        p2.Dispose()
 
     End Sub
 

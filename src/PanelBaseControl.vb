@@ -128,7 +128,10 @@ Public Class PanelBaseControl
             If Me._ShowFooter And Me._FooterHeight > 0 Then DrawFooter(G, FooterRect)
 
             ' The outline is stroked last so it lies on top of the header and footer fills.
-            G.DrawPath(New Pen(pOutline, 1), OutlinePath)
+            Using pen As New Pen(pOutline, 1)
+                G.DrawPath(pen, OutlinePath)
+            End Using
+            pOutline.Dispose()
         End If
     End Sub
 

@@ -123,7 +123,11 @@ Public Class ParameterChooser
             If Me._SelectedArray(i) Then
                 e.Graphics.FillRectangle(stB, x, 9, Me._ButtonWidth, Me._ButtonWidth)
             End If
-            e.Graphics.DrawRectangle(New Pen(Color.FromKnownColor(KnownColor.ControlLightLight)), x, 9, Me._ButtonWidth, Me._ButtonWidth)
+            Using pen As New Pen(Color.FromKnownColor(KnownColor.ControlLightLight))
+                e.Graphics.DrawRectangle(pen, x, 9, Me._ButtonWidth, Me._ButtonWidth)
+            End Using
+            stB.Dispose()
+            stP.Dispose()
 
         Next
 

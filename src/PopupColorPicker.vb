@@ -63,6 +63,9 @@ Public Class PopupColorPicker
         p.DontChange = False
         ' Blocks until a mouse-up on the chart sets DialogResult.
         ModalForm.ShowDialog()
+        ' The chart is kept for the next popup, and the form is released.
+        ModalForm.Controls.Remove(p)
+        ModalForm.Dispose()
         Cursor.Position = MemMouse
     End Sub
 End Class

@@ -123,6 +123,9 @@ Public Class ShadowBox
         brushv.InterpolationColors = cbv
         ' Both fills use the same path, so the horizontal and vertical bands stack in the corners.
         g.FillPath(brushv, path)
+        brush.Dispose()
+        brushv.Dispose()
+        If _Path Is Nothing Then path.Dispose()
 
     End Sub
 
@@ -134,8 +137,9 @@ Public Class ShadowBox
         DrawInnerDropShadow(ShadowColor, ShadowSize, MainRect, g, OutlinePath)
 
         If _DrawBevel Then
-            Dim brush As New Drawing2D.LinearGradientBrush(MainRect, SystemColors.ControlDarkDark, SystemColors.ControlLight, Drawing2D.LinearGradientMode.Vertical)
-            g.DrawPath(New Pen(brush, 1), OutlinePath)
+            Using brush As New Drawing2D.LinearGradientBrush(MainRect, SystemColors.ControlDarkDark, SystemColors.ControlLight, Drawing2D.LinearGradientMode.Vertical), pen As New Pen(brush, 1)
+                g.DrawPath(pen, OutlinePath)
+            End Using
         End If
 
     End Sub

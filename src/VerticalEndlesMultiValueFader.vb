@@ -45,6 +45,7 @@ Public Class VerticalEndlesMultiValueFader
 
         Dim p = New Pen(New SolidBrush(SystemColors.ControlDarkDark), 2)
         e.Graphics.DrawPath(p, Path)
+        Path.Dispose()
 
 
         If _AllValues Is Nothing Then

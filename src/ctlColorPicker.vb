@@ -194,8 +194,10 @@ Public Class ctlColorPicker
     End Sub
     Private Sub PaintArror(Type As Integer, g As Graphics, tX As Single)
         ' These 5 px bands in the Control colour cover the top and bottom edges of the strip.
-        g.FillRectangle(New SolidBrush(Drawing.Color.FromKnownColor(KnownColor.Control)), 0, 0, Width, 5)
-        g.FillRectangle(New SolidBrush(Drawing.Color.FromKnownColor(KnownColor.Control)), 0, Height - 5, Width, 5)
+        Using br As New SolidBrush(Drawing.Color.FromKnownColor(KnownColor.Control))
+            g.FillRectangle(br, 0, 0, Width, 5)
+            g.FillRectangle(br, 0, Height - 5, Width, 5)
+        End Using
 
         ' The marker is a 10 px white frame around an 8 px black one, centred on tX.
         g.DrawRectangle(Pens.White, tX - 5, 0, 10, Height - 1)
