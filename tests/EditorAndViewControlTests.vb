@@ -24,21 +24,22 @@ Public Class HorzImageListTests
         Assert.Equal(6, changes)
     End Sub
 
-    <Fact>
-    Sub ScrollbarShowsOnceTheTilesAndTheirGapsAreWiderThanTheStrip()
-        Dim l As New HorzImageList With {.Size = New Size(380, 84)}
-        For i = 1 To 5
+    Private Shared Function Strip(width As Integer, tiles As Integer) As HorzImageList
+        Dim l As New HorzImageList With {.Size = New Size(width, 84)}
+        For i = 1 To tiles
             l.AddItem(New HorzImageListItem With {.Name = "tile " & i})
         Next
-        Assert.True(l.Controls.OfType(Of HScrollBar)().Single().Visible)
+        Return l
+    End Function
+
+    <Fact>
+    Sub ScrollbarShowsOnceTheTilesAndTheirGapsAreWiderThanTheStrip()
+        Assert.True(Strip(380, 5).Controls.OfType(Of HScrollBar)().Single().Visible)
     End Sub
 
     <Fact>
     Sub FirstTileIsClickableAgainOnceTheRestFits()
-        Dim l As New HorzImageList With {.Size = New Size(408, 84)}
-        For i = 1 To 6
-            l.AddItem(New HorzImageListItem With {.Name = "tile " & i})
-        Next
+        Dim l = Strip(408, 6)
         Dim bar = CType(GetType(HorzImageList).GetField("Scrollbar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(l), HScrollBar)
         bar.Value = 100
         l.DeleteSelected()
