@@ -89,12 +89,12 @@ Public Class AlphaImgButton
             New Single() {-0.5, -0.5, -0.5, 0, 1}})
             Using attributes As New ImageAttributes
 
-            ' The matrix is applied only while hovering or pressed, so the idle image is drawn
-            ' untinted.
-            If MouseIsDown Or MouseIsOver Then attributes.SetColorMatrix(matrix)
+                ' The matrix is applied only while hovering or pressed, so the idle image is drawn
+                ' untinted.
+                If MouseIsDown Or MouseIsOver Then attributes.SetColorMatrix(matrix)
 
-            ' The whole image is stretched to fill the client area.
-            G.DrawImage(Image, ClientRectangle, 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel, attributes)
+                ' The whole image is stretched to fill the client area.
+                G.DrawImage(Image, ClientRectangle, 0, 0, Image.Width, Image.Height, GraphicsUnit.Pixel, attributes)
             End Using
         End If
     End Sub
