@@ -159,7 +159,6 @@ Public Class MeasureTextbox
 
         Dim res As String = ""
         Dim isFirst As Boolean = True
-        Dim countError As Integer = 0
 
         For Each o As Object In _BindingObjects
             Dim pi As PropertyInfo = o.GetType.GetProperty(_DisplayProperty)
@@ -173,8 +172,6 @@ Public Class MeasureTextbox
                         If CStr(Globals.Measurement.SystemValue_To_UserOutput(v, GetDefaultUnit())) <> res Then
                             res = ""
                             Exit For
-                        Else
-                            countError = countError + 1
                         End If
                     End If
                 End If
