@@ -249,24 +249,20 @@ Public Class MultiValueFader
             ' one entry.
             For Each [Object] In Me._Objects
                 Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
-                If Not Prop Is Nothing Then
-                    If Prop.PropertyType.IsValueType Then
+                If Prop IsNot Nothing AndAlso Prop.PropertyType.IsValueType Then
 
-                        ' Only value-type properties are read, and the value must convert to
-                        ' Single.
-                        Dim val As Single = Prop.GetValue([Object])
-                        _MemoValue.Add(val)
+                    ' Only value-type properties are read, and the value must convert to
+                    ' Single.
+                    Dim val As Single = Prop.GetValue([Object])
+                    _MemoValue.Add(val)
 
-                        If val > _HighstValue Then
-                            _HighstValue = val
-                        End If
-                        If val < _LowestValue Then
-                            _LowestValue = val
-                        End If
-
-                    Else
-                        _MemoValue.Add(0)
+                    If val > _HighstValue Then
+                        _HighstValue = val
                     End If
+                    If val < _LowestValue Then
+                        _LowestValue = val
+                    End If
+
                 Else
                     ' An object that cannot be read keeps its place with an entry that is not
                     ' written back.
