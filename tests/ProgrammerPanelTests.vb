@@ -31,6 +31,10 @@ Public Class ProgrammerBaseControlTests
         Return p
     End Function
 
+    Private Shared Function MoreButton(p As ProgrammerBaseControl) As TProgrammerFaderButton
+        Return CType(GetType(ProgrammerBaseControl).GetField("MoreButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p), TProgrammerFaderButton)
+    End Function
+
     Friend Shared Sub ClickAt(p As Control, pt As Point)
         Move(p, pt.X, pt.Y, MouseButtons.None)
         Down(p, pt.X, pt.Y)
@@ -61,7 +65,7 @@ Public Class ProgrammerBaseControlTests
         Dim hidden = menu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToList()
         Assert.Contains("Fourth", hidden)
         Assert.DoesNotContain("First", hidden)
-        Dim more = CType(GetType(ProgrammerBaseControl).GetField("MoreButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p), TProgrammerFaderButton)
+        Dim more = MoreButton(p)
         Assert.True(more.ClientRect.Right < p.Width)
         menu.Items(menu.Items.Count - 1).PerformClick()
         Assert.True(p.Buttons(3).Checked)
@@ -78,7 +82,7 @@ Public Class ProgrammerBaseControlTests
         Assert.True(p.Buttons.All(Function(b) b.Enabled))
         Dim stale = p.Buttons(3).ClientRect
         p.Width = stale.Right - 10
-        Dim more = CType(GetType(ProgrammerBaseControl).GetField("MoreButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p), TProgrammerFaderButton)
+        Dim more = MoreButton(p)
         Dim pt As New Point(stale.Right - 13, stale.Y + 3)
         Assert.False(more.ClientRect.Contains(pt))
         ClickAt(p, pt)
