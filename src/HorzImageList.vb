@@ -94,7 +94,7 @@ Public Class HorzImageList
 
     ''' <summary>
     ''' Tile width is the client height minus 9, so the default height of 84 gives 75 pixels.
-    ''' Painting and hit-testing repeat this expression and must stay in step with it.
+    ''' Painting and hit-testing both take the tile width from here.
     ''' </summary>
     Private Function GetItemWidth() As Integer
         Return ClientRectangle.Height - 4 - 5
@@ -179,7 +179,7 @@ Public Class HorzImageList
                 Dim Ypoints As Integer = 20
                 ' Example at height 84 without scrollbar: tile (x, 2, 75, 80), image (x+5, 7, 65,
                 ' 60), and the caption band from y 67 to 82.
-                Dim r As Rectangle = New Rectangle(x, Border, ClientRectangle.Height - 4 - 5, h - 4)
+                Dim r As Rectangle = New Rectangle(x, Border, GetItemWidth(), h - 4)
                 Dim r2 As Rectangle = New Rectangle(r.X + 5, r.Y + 5, r.Width - 10, r.Height - Ypoints)
                 ' Selection wins over hover, and the drag highlight below is painted over either.
                 If SelectedIndex = i Then
@@ -212,7 +212,7 @@ Public Class HorzImageList
             ' After the loop x lies just past the last tile, where the drop placeholder goes. The
             ' empty text shows only when no drag is in progress.
             If DragDropAddingNewItemDrop Then
-                Dim r As Rectangle = New Rectangle(x, Border, ClientRectangle.Height - 4 - 5, h - 4)
+                Dim r As Rectangle = New Rectangle(x, Border, GetItemWidth(), h - 4)
                 g.FillRectangle(SystemBrushes.ControlLight, r)
             ElseIf ((Items.Count = 0) AndAlso (EmptyInfoText <> "")) Then
                 g.DrawString(EmptyInfoText, BigFont, SystemBrushes.ControlLight, ClientRectangle, sf)
@@ -237,7 +237,7 @@ Public Class HorzImageList
         End If
         Dim x As Integer = Border - Scrollbar.Value
         For i As Integer = 0 To Items.Count - 1
-            Dim R As Rectangle = New Rectangle(x, Border, ClientRectangle.Height - 4 - 5, ClientRectangle.Height - 4)
+            Dim R As Rectangle = New Rectangle(x, Border, GetItemWidth(), ClientRectangle.Height - 4)
             If MouseOverRect(MouseP, R) Then
                 Return i
             End If

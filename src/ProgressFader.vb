@@ -370,9 +370,9 @@ Imports System.Drawing.Drawing2D
 
 
         Dim G As Graphics = e.Graphics
-        ' Mode 0 draws the bar and KnopFader the slider. Any other mode leaves only the
+        ' ProgressBar draws the bar and KnopFader the slider. Any other mode leaves only the
         ' background.
-        If Mode = 0 Then
+        If Mode = FaderMode.ProgressBar Then
 
             Dim BotBrush As SolidBrush = New SolidBrush(Color.FromArgb(30, 30, 30))
             G.FillRectangle(BotBrush, R)

@@ -253,9 +253,9 @@ Partial Public Class ProgressFaderDoubleFeature
         ' A low value above the high value is allowed, so the ends are swapped to keep the width
         ' positive.
         If x1 < x2 Then
-            rc_inner = New Rectangle(x1, rc_Trough.Y, x2 - x1, 8)
+            rc_inner = New Rectangle(x1, rc_Trough.Y, x2 - x1, RectTroughHeight)
         Else
-            rc_inner = New Rectangle(x2, rc_Trough.Y, x1 - x2, 8)
+            rc_inner = New Rectangle(x2, rc_Trough.Y, x1 - x2, RectTroughHeight)
         End If
 #End Region
 #Region "Außenbereich"
@@ -266,9 +266,9 @@ Partial Public Class ProgressFaderDoubleFeature
         Dim rc_Outer As Rectangle = Nothing
 
         If xa1 < xa2 Then
-            rc_Outer = New Rectangle(xa1, rc_Trough.Y, xa2 - xa1, 8)
+            rc_Outer = New Rectangle(xa1, rc_Trough.Y, xa2 - xa1, RectTroughHeight)
         Else
-            rc_Outer = New Rectangle(xa2, rc_Trough.Y, xa1 - xa2, 8)
+            rc_Outer = New Rectangle(xa2, rc_Trough.Y, xa1 - xa2, RectTroughHeight)
         End If
 #End Region
         Dim HighlightColor As Color = SystemColors.Highlight
@@ -318,7 +318,7 @@ Partial Public Class ProgressFaderDoubleFeature
             Dim mulCol As New Drawing2D.ColorBlend
 
             mulCol.Positions = New Single() {0.0F, 0.5F, 1.0F}
-            mulCol.Colors = New Color() {LuminanceColor(FillColor, MinGlow),
+            mulCol.Colors = New Color() {LuminanceColor(FillColor, 0.2F),
                                          LuminanceColor(FillColor, 0.7F),
                                          LuminanceColor(FillColor, 0.4F)}
 
