@@ -125,8 +125,8 @@ Public Class CategoryListView
         If DontChange Then Exit Sub
         MouseOverItem = -1
         GroupSortedList.Clear()
-        For Each I As Object In Items
-            GroupSortedList.Add(CType(I, CategoryListViewItem))
+        For Each I As CategoryListViewItem In Items
+            GroupSortedList.Add(I)
         Next
         ' OrderBy is a stable sort, so items in the same group keep their insertion order.
         GroupSortedList = GroupSortedList.OrderBy(Function(c As CategoryListViewItem) c.Group).ToList

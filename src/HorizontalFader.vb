@@ -183,8 +183,8 @@ Imports System.Drawing.Drawing2D
         dy = CSng(DisplayRectangle.Height)
         Return New Rectangle(CInt(ox - _Knob_Width / 2.0!),
                              CInt(oy - Knob_Height / 2.0!),
-                             CInt(_Knob_Width),
-                             CInt(_Knob_Height))
+                             _Knob_Width,
+                             _Knob_Height)
     End Function
     Private memMouse As Point
 

@@ -175,7 +175,7 @@ Public Class HorzImageList
             ' Scrolling shifts every tile left by the scrollbar value.
             Dim x As Integer = Border - Scrollbar.Value
             For i As Integer = 0 To Items.Count - 1
-                Dim item As HorzImageListItem = CType(Items.Item(i), HorzImageListItem)
+                Dim item As HorzImageListItem = Items(i)
                 Dim Ypoints As Integer = 20
                 ' Example at height 84 without scrollbar: tile (x, 2, 75, 80), image (x+5, 7, 65,
                 ' 60), and the caption band from y 67 to 82.

@@ -128,7 +128,7 @@ Public Class ColorPickerDiagram : Inherits PictureBox
         Dim R As Point
         Dim Temp As New HSLColor(Color)
         Dim P As Integer = CInt(ColorPickerDiagram.GrayScaleArea + Temp.Hue * (ColorPickerDiagram.PopupWidth - 1 - ColorPickerDiagram.GrayScaleArea))
-        Dim TempColor As Color = CType(Temp, Color)
+        Dim TempColor As Color = Temp
         ' Greys carry no usable hue, so they go to column 10, the middle of the strip.
         If (TempColor.R = TempColor.G And TempColor.B = TempColor.G) Then 
             P = ColorPickerDiagram.GrayScaleArea \ 2

@@ -240,7 +240,7 @@ Imports System.Drawing.Drawing2D
     Private Function LuminanceColor(ByVal Color As Color, ByVal V As Single) As Color
         Dim hslc As New GDIHelper.HSLColor(Color)
         hslc.Luminosity = V
-        Return CType(hslc, System.Drawing.Color)
+        Return hslc
 
     End Function
     Private Sub DrawRuler(ByVal g As Graphics, ByVal CR As Rectangle)

@@ -516,7 +516,7 @@ Partial Public Class ProgressFaderDoubleFeature
         Dim hsl As New Globals.GDIHelper.HSLColor(Color)
         hsl.Luminosity = V
 
-        Return CType(hsl, Color)
+        Return hsl
     End Function
 
     Private Enum MouseInPoints

@@ -158,9 +158,9 @@ Public Class SimpleLine
             ' The shadow uses the same points shifted by the offsets: offsets of 1 and 1 move it
             ' one pixel right and down. It is painted after the main line, so it covers it where
             ' they overlap.
-            ptStart = CType(New PointF(ptStart.X + ShadowOffsetX, ptStart.Y + ShadowOffsetY), PointF)
-            ptEnd = CType(New PointF(ptEnd.X + ShadowOffsetX, ptEnd.Y + ShadowOffsetY), PointF)
-            ptMid = CType(New PointF(ptMid.X + ShadowOffsetX, ptMid.Y + ShadowOffsetY), PointF)
+            ptStart = New PointF(ptStart.X + ShadowOffsetX, ptStart.Y + ShadowOffsetY)
+            ptEnd = New PointF(ptEnd.X + ShadowOffsetX, ptEnd.Y + ShadowOffsetY)
+            ptMid = New PointF(ptMid.X + ShadowOffsetX, ptMid.Y + ShadowOffsetY)
             gr.DrawLine(New Pen(New LinearGradientBrush(ptStart, ptMid, colorStart, ShadowColor)), ptStart, ptMid)
             gr.DrawLine(New Pen(New LinearGradientBrush(ptMid, ptEnd, ShadowColor, colorEnd)), ptMid, ptEnd)
         End If

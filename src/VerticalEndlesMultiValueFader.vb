@@ -123,8 +123,6 @@ Public Class VerticalEndlesMultiValueFader
                     Else
                         Delta = -0.25F
                     End If
-                Else
-                    Delta = Delta * 1.0F
                 End If
 
                 GridOffset += Delta
@@ -159,7 +157,7 @@ Public Class VerticalEndlesMultiValueFader
         End If
 
         vq = vv * -1 / Me.Height
-        RaiseEvent ScrollFader(Me, vq * 1.0F)
+        RaiseEvent ScrollFader(Me, vq)
         Me.Invalidate()
     End Sub
 

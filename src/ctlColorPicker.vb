@@ -243,7 +243,7 @@ Public Class ctlColorPicker
     End Property
 
     Private Sub Raise_Event()
-        MousePos = ((_canvas.Width - 10) / 1.0F * _ValuePosition) + 5
+        MousePos = ((_canvas.Width - 10) * _ValuePosition) + 5
         If MousePos < 5 Then MousePos = 5
         ' Keeps the sampled X at least 5 px inside both ends of the control.
         If MousePos > Width - 6 Then MousePos = Width - 6
