@@ -171,8 +171,6 @@ Imports System.Drawing.Drawing2D
     ''' become whole pixels here.
     ''' </summary>
     Private Sub PaintButton(ByVal g As Graphics, ByVal btn As ButtonGroupItem, ByVal pxX As Int32, pxY As Int32)
-        Dim Item As ButtonGroupItem = btn
-
         Dim BackColor1 As Color = SystemColors.ControlLight
         Dim BackColor2 As Color = SystemColors.ControlDark
 
@@ -197,14 +195,14 @@ Imports System.Drawing.Drawing2D
         End If
 
 
-        If Item.Image IsNot Nothing Then
+        If btn.Image IsNot Nothing Then
             ' The icon is centred and nudged 4 px down. Example: cell 64 and icon 24 put it at
             ' x+20, y+24.
             Dim rect2 As New Rectangle(rect.X + (rect.Width / 2) - (_IconSize / 2), 4 + rect.Y + (rect.Height / 2) - (_IconSize / 2), _IconSize, _IconSize)
-            g.DrawImage(Item.Image, rect2)
+            g.DrawImage(btn.Image, rect2)
         End If
 
-        If Item.HasPaletteColor Then
+        If btn.HasPaletteColor Then
             Dim rect2 As Rectangle
             ' With a caption, the swatch is a strip IconSize by IconSize/3 placed 10 px below
             ' centre. Without one, it fills the icon area and covers any icon.
@@ -213,14 +211,14 @@ Imports System.Drawing.Drawing2D
             Else
                 rect2 = New Rectangle(rect.X + (rect.Width / 2) - (_IconSize / 2), 4 + rect.Y + (rect.Height / 2) - (_IconSize / 2), _IconSize, _IconSize)
             End If
-            Using palette As New SolidBrush(Item.PaletteColor)
+            Using palette As New SolidBrush(btn.PaletteColor)
                 g.FillRectangle(palette, rect2)
             End Using
         End If
 
         If btn.Text <> "" Then
             Dim RectText As Rectangle = rect
-            If Item.Image IsNot Nothing Then
+            If btn.Image IsNot Nothing Then
                 ' With an icon, the caption moves to the lower half of the cell.
                 RectText = New Rectangle(rect.X, rect.Y + (rect.Height / 2), rect.Width, rect.Height / 2)
             End If
@@ -228,10 +226,10 @@ Imports System.Drawing.Drawing2D
             ' A dark copy 1 px higher is drawn first, so the coloured text sits on a shadow.
             rect3.Y -= 1
 
-            g.DrawString(Item.Text, Me.Font, SystemBrushes.ControlDarkDark, rect3, sf)
+            g.DrawString(btn.Text, Me.Font, SystemBrushes.ControlDarkDark, rect3, sf)
 
-            Dim textbrush As SolidBrush = New SolidBrush(Item.TextColor)
-            g.DrawString(Item.Text, Me.Font, textbrush, RectText, sf)
+            Dim textbrush As SolidBrush = New SolidBrush(btn.TextColor)
+            g.DrawString(btn.Text, Me.Font, textbrush, RectText, sf)
             textbrush.Dispose()
             textbrush = Nothing
         End If

@@ -151,8 +151,7 @@ Public Class CategoryListView
                 Y += ItemSize.Height + ItemBorder
                 Col += 1
             End If
-            Dim ItemRect As Rectangle = New Rectangle(x, Y, ItemSize.Width, ItemSize.Height)
-            Item.Rect = ItemRect
+            Item.Rect = New Rectangle(x, Y, ItemSize.Width, ItemSize.Height)
             x += ItemSize.Width + ItemBorder
         Next
 

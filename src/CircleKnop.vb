@@ -154,10 +154,9 @@ Public Class CircleKnop
         Dim circleRect As Rectangle = GetCircleRect()
         Dim [center] As New Point(CInt(circleRect.X + circleRect.Width / 2.0), CInt(circleRect.Y + circleRect.Height / 2.0))
         Dim relativeCenter As Point = MP - CType([center], Size)
-        Dim RC As PointF = relativeCenter
         Dim Angle As Single
         If Hemisphere Then
-            Angle = CSng(Math.Atan2(RC.X, RC.Y))
+            Angle = CSng(Math.Atan2(relativeCenter.X, relativeCenter.Y))
             Angle = Angle * (180 / Math.PI)
             Angle = 180 - Angle
             ' Half-circle mode limits the result to [0, 180]. The upper-left quarter snaps to 0,
@@ -165,7 +164,7 @@ Public Class CircleKnop
             If Angle > 270 And Angle < 360 Then Angle = 0
             If Angle > 180 And Angle <= 270 Then Angle = 180
         Else
-            Angle = CSng(Math.PI - Math.Atan2(RC.X, RC.Y)) * (180 / Math.PI)
+            Angle = CSng(Math.PI - Math.Atan2(relativeCenter.X, relativeCenter.Y)) * (180 / Math.PI)
         End If
         Return Angle
     End Function

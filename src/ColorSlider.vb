@@ -71,10 +71,9 @@ Public Class ColorSlider
         ' Draw the slider bar
         g.FillRectangle(New LinearGradientBrush(New Point(0, 0), New Point(Width, 0), StartColor, EndColor), New Rectangle(0, 0, Width, Height - PinHeight))
         ' The triangle's base is PinHeight wide, with half of it on each side of the tip.
-        Dim pinHalfWidth As Integer = PinHeight
         ' Position of the pin
         Dim pinPosition As New Point(CInt(Value / 255 * Width), Height - PinHeight - 1)
-        Dim points As Point() = New Point() {New Point(pinPosition.X, pinPosition.Y), New Point(CInt(pinPosition.X + pinHalfWidth / 2), pinPosition.Y + PinHeight), New Point(CInt(pinPosition.X - pinHalfWidth / 2), pinPosition.Y + PinHeight), New Point(pinPosition.X, pinPosition.Y)}
+        Dim points As Point() = New Point() {New Point(pinPosition.X, pinPosition.Y), New Point(CInt(pinPosition.X + PinHeight / 2), pinPosition.Y + PinHeight), New Point(CInt(pinPosition.X - PinHeight / 2), pinPosition.Y + PinHeight), New Point(pinPosition.X, pinPosition.Y)}
         ' Draw the pin
         g.FillPolygon(New SolidBrush(PinColor), points)
         g.DrawPolygon(New Pen(Brushes.Black), points)
@@ -82,11 +81,10 @@ Public Class ColorSlider
     Private Sub Paint_Vertical(g As Graphics)
         ' Draw the slider bar
         g.FillRectangle(New LinearGradientBrush(New Point(0, 0), New Point(0, Height), EndColor, StartColor), New Rectangle(0, 0, Width - PinHeight, Height))
-        Dim pinHalfHeight As Integer = PinHeight
         ' Vertical runs bottom-up: Value 0 sits at Y = Height and 255 at the top. The reversed
         ' gradient puts StartColor at the bottom to match.
         Dim pinPosition As New Point(Width - PinHeight - 1, CInt(Height - Value / 255 * Height))
-        Dim points As Point() = New Point() {New Point(pinPosition.X, pinPosition.Y), New Point(pinPosition.X + PinHeight, CInt(pinPosition.Y + pinHalfHeight / 2)), New Point(pinPosition.X + PinHeight, CInt(pinPosition.Y - pinHalfHeight / 2)), New Point(pinPosition.X, pinPosition.Y)}
+        Dim points As Point() = New Point() {New Point(pinPosition.X, pinPosition.Y), New Point(pinPosition.X + PinHeight, CInt(pinPosition.Y + PinHeight / 2)), New Point(pinPosition.X + PinHeight, CInt(pinPosition.Y - PinHeight / 2)), New Point(pinPosition.X, pinPosition.Y)}
         ' Draw the pin
         g.FillPolygon(New SolidBrush(PinColor), points)
         g.DrawPolygon(New Pen(Brushes.Black), points)

@@ -77,13 +77,11 @@ Public Class GradientPicker
 
     Private Function GetButtonRect(Position As Single) As Rectangle
         Dim PickRect As New Rectangle(MyRectangle.Left + 5, MyRectangle.Top + 15, MyRectangle.Width - ButtonWidth, MyRectangle.Height - 15)
-        Dim BoderRect As New Rectangle(MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, 15)
-
         ' With a width of 328, PickRect is 318 wide. Position 0.5 gives x = 164, so the 10-pixel
         ' button spans 159..169 with its tip over that point of the gradient.
         Dim x As Integer = CInt(Position * (PickRect.Width) + PickRect.Left)
 
-        Return New Rectangle(x - 5, BoderRect.Top, ButtonWidth, 15)
+        Return New Rectangle(x - 5, MyRectangle.Top, ButtonWidth, ButtonHeight)
     End Function
 
     Private Function GetColors() As Color()
@@ -115,7 +113,6 @@ Public Class GradientPicker
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
         Dim PickRect As New Rectangle(MyRectangle.Left + 5, MyRectangle.Top + 15, MyRectangle.Width - ButtonWidth, MyRectangle.Height - 15)
-        Dim BoderRect As New Rectangle(MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, 15)
 
         g.FillRectangle(SystemBrushes.Control, MyRectangle)
 
@@ -140,7 +137,6 @@ Public Class GradientPicker
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
         Dim PickRect As New Rectangle(MyRectangle.Left + 5, MyRectangle.Top + 15, MyRectangle.Width - ButtonWidth, MyRectangle.Height - 15)
-        Dim BoderRect As New Rectangle(MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, 15)
 
         g.FillRectangle(SystemBrushes.Control, MyRectangle)
 

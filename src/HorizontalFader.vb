@@ -178,9 +178,6 @@ Imports System.Drawing.Drawing2D
         ox = CSng(Knob_Width / 2 + dw * _Value)
         Dim oy As Single
         oy = CSng(CDbl(DisplayRectangle.Height) / 2.0!)
-        Dim dx, dy As Single
-        dx = CSng(DisplayRectangle.Width)
-        dy = CSng(DisplayRectangle.Height)
         Return New Rectangle(CInt(ox - _Knob_Width / 2.0!),
                              CInt(oy - Knob_Height / 2.0!),
                              _Knob_Width,
@@ -237,8 +234,7 @@ Imports System.Drawing.Drawing2D
     ''' with a 24 pixel knob.
     ''' </summary>
     Private Sub ChangeValue(ByVal DeltaPixel As Single)
-        Dim tmp2 As Single = (1.0F / (DisplayRectangle.Width - _Knob_Width)) * DeltaPixel
-        _Value -= tmp2
+        _Value -= (1.0F / (DisplayRectangle.Width - _Knob_Width)) * DeltaPixel
 
         ' Clamping here keeps user input within 0..1 before the event carries the value out.
         If (_Value > 1.0F) Then _Value = 1.0F

@@ -497,8 +497,6 @@ Public Class InputLabel
         End If
         If Not Me.Enabled And Not Me.ShowValueOnDisable Then DrawValue = "---"
 
-        Dim sizes As SizeF = e.Graphics.MeasureString(DrawValue, Me.Font, Me.Width - 1, sf)
-
         Dim SB As System.Drawing.SolidBrush = New System.Drawing.SolidBrush(PaintedColor)
         Dim r As Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
 

@@ -125,7 +125,6 @@ Public Class PanTiltPicker
 
             Dim Delta As PointF = New PointF(e.X - MemPoint.X, e.Y - MemPoint.Y)
             MemPoint = e.Location
-            Dim Center As Point = Me.PointToScreen(New Point(Me.Left + Me.Width / 2, Me.Top + Me.Height / 2))
             Dim ActuallPos As Point = Cursor.Position
 
             ' The control keeps mouse capture while a button is held, so moves outside arrive
@@ -157,8 +156,7 @@ Public Class PanTiltPicker
                 Return
             End If
             Delta = New PointF(Delta.X * FineFactor, Delta.Y * FineFactor)
-            Dim CursorP1 As PointF = New PointF(StartPoint.X + Delta.X, StartPoint.Y + Delta.Y)
-            StartPoint = CursorP1
+            StartPoint = New PointF(StartPoint.X + Delta.X, StartPoint.Y + Delta.Y)
 
             ' StartPoint itself is not clamped, so after dragging past an edge the excess must be
             ' dragged back before the value changes.

@@ -118,7 +118,6 @@ Public Class ParameterChooser
             Dim BColour As Color = Color.FromKnownColor(KnownColor.ControlLightLight)
             If Me._SelectedArray(i) Then BColour = Color.LightGreen
             Dim stB As New SolidBrush(BColour)
-            Dim stP As New Pen(BColour)
             e.Graphics.DrawString(Str, SmalFont, stB, x + Me._ButtonWidth / 2 - Bounds.Width / 2, 0)
             If Me._SelectedArray(i) Then
                 e.Graphics.FillRectangle(stB, x, 9, Me._ButtonWidth, Me._ButtonWidth)
@@ -127,7 +126,6 @@ Public Class ParameterChooser
                 e.Graphics.DrawRectangle(pen, x, 9, Me._ButtonWidth, Me._ButtonWidth)
             End Using
             stB.Dispose()
-            stP.Dispose()
 
         Next
 

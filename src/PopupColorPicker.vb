@@ -108,9 +108,7 @@ Public Class ColorPickerDiagram : Inherits PictureBox
     Public Function PositionToColor(MP As Point) As Color 
         Dim R As Color
         If MP.X < ColorPickerDiagram.GrayScaleArea Then
-            Dim V As Single = MP.X / (ColorPickerDiagram.GrayScaleArea - 1)
             Dim M2 As Single = MP.Y / ColorPickerDiagram.PopupHeight
-            V = Clamp(V, 0, 1)
             M2 = Clamp(M2, 0, 1)
             ' Grey depends on Y only; e.g. Y 100 of 200 gives 0.5, so grey level 128.
             R = Color.FromArgb(CInt(M2 * 255), CInt(M2 * 255), CInt(M2 * 255))
@@ -125,7 +123,6 @@ Public Class ColorPickerDiagram : Inherits PictureBox
         Return R
     End Function
     Public Function ColorToPosition(  Color As Color) As Point
-        Dim R As Point
         Dim Temp As New HSLColor(Color)
         Dim P As Integer = CInt(ColorPickerDiagram.GrayScaleArea + Temp.Hue * (ColorPickerDiagram.PopupWidth - 1 - ColorPickerDiagram.GrayScaleArea))
         Dim TempColor As Color = Temp
@@ -134,8 +131,7 @@ Public Class ColorPickerDiagram : Inherits PictureBox
             P = ColorPickerDiagram.GrayScaleArea \ 2
         End If
         Dim M2 As Integer = CInt(Temp.Luminosity * (ColorPickerDiagram.PopupHeight - 1))
-        R = New Point(P, M2)
-        Return R
+        Return New Point(P, M2)
     End Function
 
     Private Sub PB_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
@@ -156,7 +152,6 @@ Public Class ColorPickerDiagram : Inherits PictureBox
     End Sub
 
     Private Sub PB_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
-        Dim Pos As Point = ColorToPosition(PickedColor)
         ' Marks the last mouse position, not the point derived from PickedColor.
         e.Graphics.DrawEllipse(Pens.Black, New Rectangle(mP.X - 5, mP.Y - 5, 10, 10))
     End Sub

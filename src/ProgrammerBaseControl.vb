@@ -323,13 +323,12 @@ Public Class ProgrammerBaseControl
     ''' More is drawn pressed while any button hidden in its menu is checked.
     ''' </summary>
     Private Function MoreButtonMustBeDown() As Boolean
-        Dim Result As Boolean = False
         For i As Integer = MaxVisibleButtons To Me.Buttons.Count - 1
             If Me.Buttons(i).Checked Then
                 Return True
             End If
         Next
-        Return Result
+        Return False
     End Function
     ''' <summary>
     ''' Call this after changing Buttons or footer settings; the property setters only repaint and

@@ -293,15 +293,12 @@ Partial Public Class ProgressFaderDoubleFeature
 
         e.Graphics.DrawPath(New Pen(penMuldeFader, 1), pathMuldeFader)
 
-        Dim cy As Integer
-        cy = DrawingRectangle.Height - 2
-
         ' The knob rectangles are stored here and used later for hit testing in OnMouseDown.
         ' Before the first paint they are empty.
-        rc_Min = New Rectangle(xa1 - cy / 2, yMitte - cy / 2, cy, cy)
+        rc_Min = New Rectangle(xa1 - KnopHoehe / 2, yMitte - KnopHoehe / 2, KnopHoehe, KnopHoehe)
         PaintKnob(e, rc_Min, 1)
 
-        rc_Max = New Rectangle(xa2 - cy / 2, yMitte - cy / 2, cy, cy)
+        rc_Max = New Rectangle(xa2 - KnopHoehe / 2, yMitte - KnopHoehe / 2, KnopHoehe, KnopHoehe)
         PaintKnob(e, rc_Max, 2)
 
     End Sub
@@ -339,7 +336,6 @@ Partial Public Class ProgressFaderDoubleFeature
         ' With knob height set to control height minus 2, a control 14 px high or less draws no
         ' knobs. Hit testing still uses their rectangles.
         If KnopRect.Height <= 12 Or KnopRect.Width <= 12 Then Exit Sub
-        Dim knopHoehe As Integer = KnopRect.Height
         Dim d As Integer = 5
         Dim KnopKernRect As Rectangle = Rectangle.Inflate(KnopRect, -d, -d)
 

@@ -99,7 +99,6 @@ Public Class VerticalEndlesMultiValueFader
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
-        ee = e
         MyBase.OnMouseDown(e)
         memY = e.Y
         qb = 0
@@ -110,7 +109,6 @@ Public Class VerticalEndlesMultiValueFader
         qb += 1
         If qb >= 2 Then
             qb = 0
-            ee = e
             MyBase.OnMouseMove(e)
             If e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right Then
                 Dim Delta As Single = e.Y - memY
@@ -129,17 +127,14 @@ Public Class VerticalEndlesMultiValueFader
                 ' 23 + 3 = 26 wraps to 2, and 23 + 51 = 74 wraps to 2 as well.
                 If GridOffset > GridStep Then GridOffset = GridOffset Mod GridStep
                 If GridOffset < 0 Then GridOffset = GridOffset Mod GridStep + GridStep
-                vDelta = Delta
                 ' Dragging 59 px up on a 236 px control reports +0.25.
-                vq = vDelta * -1 / Me.Height
-                RaiseEvent ScrollFader(Me, vq)
+                RaiseEvent ScrollFader(Me, Delta * -1 / Me.Height)
                 Me.Invalidate()
             End If
         End If
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
-        ee = e
         MyBase.OnMouseUp(e)
         Me.Invalidate()
     End Sub
@@ -156,16 +151,11 @@ Public Class VerticalEndlesMultiValueFader
             vv = mw
         End If
 
-        vq = vv * -1 / Me.Height
-        RaiseEvent ScrollFader(Me, vq)
+        RaiseEvent ScrollFader(Me, vv * -1 / Me.Height)
         Me.Invalidate()
     End Sub
 
-    Private vDelta As Single = 0.0F
-    Dim cnt As Integer = 0
     Dim qb As Integer = 0
-    Dim vq As Single = 0.0F
-    Dim ee As MouseEventArgs
 
     ''' <summary>
     ''' The getter returns the live list; edits through it are neither sorted nor repainted.

@@ -55,8 +55,7 @@ Public Class ctlColorPicker
         ' Keeps a 5 px margin at each end. For example, canvas width 364 with v 0.5 gives 354 ×
         ' 0.5 + 5 = 182.
         MousePos = ((_canvas.Width - 10) * _ValuePosition) + 5
-        Dim newColor As Color = _canvas.GetPixel(CInt(MousePos), CInt(Height / 2))
-        _PickColor = newColor
+        _PickColor = _canvas.GetPixel(CInt(MousePos), CInt(Height / 2))
         Raise_Event()
         Invalidate()
     End Sub
@@ -209,8 +208,7 @@ Public Class ctlColorPicker
         End If
 
         ' This updates _PickColor without raising PickColor.
-        Dim newColor As Color = _canvas.GetPixel(CInt(MousePos), CInt(Height / 2))
-        _PickColor = newColor
+        _PickColor = _canvas.GetPixel(CInt(MousePos), CInt(Height / 2))
 
     End Sub
 
@@ -248,8 +246,7 @@ Public Class ctlColorPicker
         ' Keeps the sampled X at least 5 px inside both ends of the control.
         If MousePos > Width - 6 Then MousePos = Width - 6
 
-        Dim newColor As Color = _canvas.GetPixel(CInt(MousePos), CInt(Height / 2))
-        _PickColor = newColor
+        _PickColor = _canvas.GetPixel(CInt(MousePos), CInt(Height / 2))
         RaiseEvent PickColor(Me, _PickColor)
     End Sub
 
