@@ -6,10 +6,10 @@ Imports Globals
 Public Class CollapsPanel
     Private _Expandet As Boolean = True
     Private _OldHeight As Single = 0
-    Private img1 As Image = My.Resources.iconpagenext16
-    Private img2 As Image = My.Resources.iconpageprev16
-    Private imgSel1 As Image = My.Resources.LED_Off
-    Private imgSel2 As Image = My.Resources.LED_On
+    Private ImgExpanded As Image = My.Resources.iconpagenext16
+    Private ImgCollapsed As Image = My.Resources.iconpageprev16
+    Private ImgUnselected As Image = My.Resources.LED_Off
+    Private ImgSelected As Image = My.Resources.LED_On
     Private MyControl As Control
     Private _Selected As Boolean = False
     Public Event ClickOnSelection(ByVal sender As Object, IncludedControl As Control)
@@ -48,10 +48,10 @@ Public Class CollapsPanel
                 ' it.
                 _OldHeight = Height
                 Height = pnHead.Height
-                picExpand.BackgroundImage = img2
+                picExpand.BackgroundImage = ImgCollapsed
             Else
                 Height = _OldHeight
-                picExpand.BackgroundImage = img1
+                picExpand.BackgroundImage = ImgExpanded
             End If
         End Set
     End Property
@@ -64,15 +64,15 @@ Public Class CollapsPanel
         Set(value As Boolean)
             _Selected = value
             If value Then
-                btnIsSelected.BackgroundImage = imgSel2
+                btnIsSelected.BackgroundImage = ImgSelected
             Else
-                btnIsSelected.BackgroundImage = imgSel1
+                btnIsSelected.BackgroundImage = ImgUnselected
             End If
         End Set
 
     End Property
 
-    Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles picExpand.Click
+    Private Sub picExpand_Click(sender As Object, e As EventArgs) Handles picExpand.Click
         Expandet = Not Expandet
     End Sub
 

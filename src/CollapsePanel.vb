@@ -89,29 +89,29 @@ Public Class CollapsePanel
         Dim br As New Drawing2D.LinearGradientBrush(New PointF(0, 0), New PointF(0, Header.Height), HeaderColorUp, HeaderColorDown)
         e.Graphics.FillRectangle(br, Header.ClientRectangle)
         br.Dispose()
-        Dim tmpc As Color = HeaderFontColor
-        Dim bj As Integer = 50
+        Dim CaptionColor As Color = HeaderFontColor
+        Dim Dimming As Integer = 50
         If Not MouseOverHeader Then
             ' When the pointer is away, each channel is lowered by 50. Math.Abs keeps low channels
             ' non-negative, so R=200 gives 150 and R=30 gives 20. Alpha is dropped, so the result
             ' is opaque.
-            tmpc = Color.FromArgb(Math.Abs(tmpc.R - bj), Math.Abs(tmpc.G - bj), Math.Abs(tmpc.B - bj))
+            CaptionColor = Color.FromArgb(Math.Abs(CaptionColor.R - Dimming), Math.Abs(CaptionColor.G - Dimming), Math.Abs(CaptionColor.B - Dimming))
         End If
         ' The caption starts at x=20, clear of the arrow, and is centred vertically: a header of
         ' 25 and a font height of 13 give y=6.
-        e.Graphics.DrawString(HeaderText, Font, New SolidBrush(tmpc), New Point(20, HeaderHeight / 2 - (Me.Font.GetHeight / 2)))
-        Dim fx As Integer = 10
+        e.Graphics.DrawString(HeaderText, Font, New SolidBrush(CaptionColor), New Point(20, HeaderHeight / 2 - (Me.Font.GetHeight / 2)))
+        Dim ArrowX As Integer = 10
         ' With a header of 25, 12.5-6 rounds to 6, so the 10-pixel arrow spans y=6 to 16.
-        Dim fy As Integer = (HeaderHeight / 2) - 6
-        Dim p() As Point = {}
+        Dim ArrowY As Integer = (HeaderHeight / 2) - 6
+        Dim Arrow() As Point = {}
         ' When collapsed, a right-pointing triangle is drawn; when expanded, one pointing down.
         ' The last point repeats the first.
         If Collapsed Then
-            p = {New Point(fx, fy), New Point(fx, fy + 10), New Point(fx + 5, fy + 5), New Point(fx, fy)}
+            Arrow = {New Point(ArrowX, ArrowY), New Point(ArrowX, ArrowY + 10), New Point(ArrowX + 5, ArrowY + 5), New Point(ArrowX, ArrowY)}
         Else
-            p = {New Point(fx - 5, fy + 5), New Point(fx, fy + 10), New Point(fx + 5, fy + 5), New Point(fx - 5, fy + 5)}
+            Arrow = {New Point(ArrowX - 5, ArrowY + 5), New Point(ArrowX, ArrowY + 10), New Point(ArrowX + 5, ArrowY + 5), New Point(ArrowX - 5, ArrowY + 5)}
         End If
-        e.Graphics.FillPolygon(New SolidBrush(tmpc), p)
+        e.Graphics.FillPolygon(New SolidBrush(CaptionColor), Arrow)
 
     End Sub
     Private Sub Header_Click(sender As Object, e As EventArgs) Handles Header.Click
@@ -128,7 +128,7 @@ Public Class CollapsePanel
     ''' <summary>
     ''' This is bound to MouseEnter, so the caption brightens as soon as the pointer enters.
     ''' </summary>
-    Private Sub Header_MouseHover(sender As Object, e As EventArgs) Handles Header.MouseEnter
+    Private Sub Header_MouseEnter(sender As Object, e As EventArgs) Handles Header.MouseEnter
         MouseOverHeader = True
         Header.Invalidate()
     End Sub

@@ -92,7 +92,7 @@ Imports System.Drawing.Drawing2D
         ' Drawn after the background so the text stays visible, and before the knob so the knob
         ' covers it.
         If _Text <> "" Then
-            PaintVerticaltext(e.Graphics)
+            PaintHorizontalText(e.Graphics)
         End If
         PaintKnob(e.Graphics)
     End Sub
@@ -146,7 +146,7 @@ Imports System.Drawing.Drawing2D
         End Using
     End Sub
 
-    Private Sub PaintVerticaltext(ByVal g As Graphics)
+    Private Sub PaintHorizontalText(ByVal g As Graphics)
         Dim sizef As SizeF
         sizef = g.MeasureString(_Text, Font)
         Dim pos As Single
@@ -185,7 +185,7 @@ Imports System.Drawing.Drawing2D
     End Function
     Private memMouse As Point
 
-    Private Sub VerticalFader_MouseEnter(ByVal Sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseEnter
+    Private Sub HorizontalFader_MouseEnter(ByVal Sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseEnter
         memMouseOver = True
         Invalidate()
         ' Taking focus on hover lets the wheel work without a click, because Windows Forms sends
@@ -193,17 +193,17 @@ Imports System.Drawing.Drawing2D
         Focus()
     End Sub
 
-    Private Sub VerticalFader_MouseLeave(ByVal Sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
+    Private Sub HorizontalFader_MouseLeave(ByVal Sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
         memMouseOver = False
         Invalidate()
     End Sub
 
 
-    Private Sub VerticalFader_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
+    Private Sub HorizontalFader_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         memMouse = e.Location
     End Sub
 
-    Private Sub VerticalFader_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub HorizontalFader_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         ' Movement is measured from the previous event, so memMouse is updated after every step.
         If CInt(e.Button) <> 0 Then
             Dim n As Single = 0.0F
@@ -216,11 +216,11 @@ Imports System.Drawing.Drawing2D
         End If
     End Sub
 
-    Private Sub VerticalFader_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
+    Private Sub HorizontalFader_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
         RaiseEvent OnChangeValue(Me, _Value)
     End Sub
 
-    Private Sub VerticalFader_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+    Private Sub HorizontalFader_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
         ' One wheel notch reports a Delta of 120 and becomes one pixel of travel. Turning the
         ' wheel away from the user raises the value.
         Dim change As Single = CSng(1 / 120 * e.Delta)

@@ -104,8 +104,8 @@ Public Class HorzImageList
 #Region "Methods"
     Public Sub AddItem(Item As HorzImageListItem)
         Items.Add(Item)
-        Dim MaxLenght As Integer = Items.Count * (GetItemWidth() + Border)
-        If MaxLenght > ClientRectangle.Width Then
+        Dim MaxLength As Integer = Items.Count * (GetItemWidth() + Border)
+        If MaxLength > ClientRectangle.Width Then
             Scrollbar.Visible = True
             ' Example: six tiles of 75 and their gaps at width 408 give 462 - 408 + 75 = 129.
             Scrollbar.Maximum = Items.Count * (GetItemWidth() + Border) - ClientRectangle.Width + GetItemWidth()
@@ -176,11 +176,11 @@ Public Class HorzImageList
             Dim x As Integer = Border - Scrollbar.Value
             For i As Integer = 0 To Items.Count - 1
                 Dim item As HorzImageListItem = Items(i)
-                Dim Ypoints As Integer = 20
+                Dim CaptionHeight As Integer = 20
                 ' Example at height 84 without scrollbar: tile (x, 2, 75, 80), image (x+5, 7, 65,
                 ' 60), and the caption band from y 67 to 82.
                 Dim r As Rectangle = New Rectangle(x, Border, GetItemWidth(), h - 4)
-                Dim r2 As Rectangle = New Rectangle(r.X + 5, r.Y + 5, r.Width - 10, r.Height - Ypoints)
+                Dim r2 As Rectangle = New Rectangle(r.X + 5, r.Y + 5, r.Width - 10, r.Height - CaptionHeight)
                 ' Selection wins over hover, and the drag highlight below is painted over either.
                 If SelectedIndex = i Then
                     g.FillRectangle(SystemBrushes.Highlight, r)

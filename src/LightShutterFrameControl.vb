@@ -121,9 +121,9 @@ Public Class LightShutterFrameControl
     ''' <summary>
     ''' Degrees per radian: multiplying converts radians to degrees, dividing converts degrees back.
     ''' </summary>
-    Private Const PI4 As Double = 180 / Math.PI
+    Private Const DegreesPerRadian As Double = 180 / Math.PI
         Private _Frames As New List(Of FrameShutter)
-        Private CFrame As FrameShutter = Nothing
+        Private GrabbedFrame As FrameShutter = Nothing
         Private _BarnDoors As Boolean = False
         Public Sub New()
 
@@ -171,8 +171,8 @@ Public Class LightShutterFrameControl
         End Sub
 
         Private Sub DrawFrames(ByVal g As Graphics)
-            For Each Ct As FrameShutter In _Frames
-                DrawFrameShutter(g, Ct)
+            For Each Frame As FrameShutter In _Frames
+                DrawFrameShutter(g, Frame)
             Next
         End Sub
 
@@ -188,7 +188,7 @@ Public Class LightShutterFrameControl
             Dim P2 As New PointF(1, b)
             Dim MDY As Single = P2.Y - P1.Y
             Dim MDX As Single = P2.X - P1.X
-            Dim Angle As Single = Math.Atan2(MDY, MDX) * PI4
+            Dim Angle As Single = Math.Atan2(MDY, MDX) * DegreesPerRadian
             Dim AngleNew As Single = 90 - Angle - 90
 
             If AngleNew < -30 Then AngleNew = -30
@@ -227,20 +227,20 @@ Public Class LightShutterFrameControl
             End If
             ' The grab point is the middle of the arc at 0.8R from the center, so it lies inside
             ' the drawn blade.
-            Dim HotSpotX As Single = Center.X + (R * 0.8F) * Math.Sin((AngleStart + 90) / PI4)
-            Dim HotSpotY As Single = Center.Y + (R * 0.8F) * Math.Cos((AngleStart + 90) / PI4)
+            Dim HotSpotX As Single = Center.X + (R * 0.8F) * Math.Sin((AngleStart + 90) / DegreesPerRadian)
+            Dim HotSpotY As Single = Center.Y + (R * 0.8F) * Math.Cos((AngleStart + 90) / DegreesPerRadian)
             CurrentFrame.HotSpot = New PointF(HotSpotX, HotSpotY)
-            Dim Pathy As New System.Drawing.Drawing2D.GraphicsPath()
+            Dim BladePath As New System.Drawing.Drawing2D.GraphicsPath()
             Dim FirstX As Single
             Dim FirstY As Single
             Dim PrevX As Single
             Dim PrevY As Single
             For Angle As Integer = AngleSweep To AngleSweep + 180 Step 30
                 Dim am As Single = Angle + AngleStart
-                Dim X As Single = Center.X + R * Math.Sin(am / PI4)
-                Dim Y As Single = Center.Y + R * Math.Cos(am / PI4)
+                Dim X As Single = Center.X + R * Math.Sin(am / DegreesPerRadian)
+                Dim Y As Single = Center.Y + R * Math.Cos(am / DegreesPerRadian)
                 If Angle > AngleSweep Then
-                    Pathy.AddLine(PrevX, PrevY, X, Y)
+                    BladePath.AddLine(PrevX, PrevY, X, Y)
                 Else
                     FirstX = X
                     FirstY = Y
@@ -248,12 +248,12 @@ Public Class LightShutterFrameControl
                 PrevX = X
                 PrevY = Y
             Next
-            Pathy.AddLine(PrevX, PrevY, FirstX, FirstY)
+            BladePath.AddLine(PrevX, PrevY, FirstX, FirstY)
             Using br As New SolidBrush(Color.FromArgb(255, SystemColors.ControlLight))
-                g.FillPath(br, Pathy)
+                g.FillPath(br, BladePath)
             End Using
-            g.DrawPath(Pens.Black, Pathy)
-            Pathy.Dispose()
+            g.DrawPath(Pens.Black, BladePath)
+            BladePath.Dispose()
             ' The 10 pixel dot matches the ±5 pixel square used for hit testing in OnMouseMove.
             g.FillEllipse(SystemBrushes.Highlight, HotSpotX - 5, HotSpotY - 5, 10, 10)
 
@@ -289,81 +289,77 @@ Public Class LightShutterFrameControl
                 Return Ry
             End If
         End Function
-        Dim cx As Single
-        Dim cy As Single
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
-            cx = e.X
-            cy = e.Y
         End Sub
         Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
             MyBase.OnMouseMove(e)
             ' With no button held, this picks the first blade whose grab point is within 5 pixels
-            ' on each axis and keeps it in CFrame. A drag then stays on that blade even when the
+            ' on each axis and keeps it in GrabbedFrame. A drag then stays on that blade even when the
             ' pointer leaves its grab point, and pressing away from every grab point drags
             ' nothing.
             If e.Button = System.Windows.Forms.MouseButtons.None Then
-                CFrame = Nothing
-                For Each X As FrameShutter In Me.Frames
-                    If e.X >= X.HotSpot.X - 5 And e.X <= X.HotSpot.X + 5 And e.Y >= X.HotSpot.Y - 5 And e.Y <= X.HotSpot.Y + 5 Then
-                        CFrame = X
+                GrabbedFrame = Nothing
+                For Each Frame As FrameShutter In Me.Frames
+                    If e.X >= Frame.HotSpot.X - 5 And e.X <= Frame.HotSpot.X + 5 And e.Y >= Frame.HotSpot.Y - 5 And e.Y <= Frame.HotSpot.Y + 5 Then
+                        GrabbedFrame = Frame
                         Exit For
                     End If
                 Next
-                If CFrame Is Nothing Then
+                If GrabbedFrame Is Nothing Then
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 Else
                     Me.Cursor = Cursors.Cross
                     Exit Sub
                 End If
-            ElseIf e.Button = System.Windows.Forms.MouseButtons.Left And CFrame IsNot Nothing Then
+            ElseIf e.Button = System.Windows.Forms.MouseButtons.Left And GrabbedFrame IsNot Nothing Then
                 Dim Radius As Single = Me.GetRadius
                 Dim FixedOffsetA As Single = Radius * 0.1
                 Dim OffsetA As Single = 0
                 Dim OffsetMovementA As Single = 0
                 Dim OffsetMovementB As Single = 0
                 'CalculateShutter "A" value
-                If CFrame.Index = 0 Then 'Top
+                If GrabbedFrame.Index = 0 Then 'Top
                     ' OffsetA is the pointer's distance from the grab point along the blade's
                     ' axis, in units of Radius, with the sign flipped per side so that moving
                     ' toward the middle raises A and B.
-                    OffsetA = (1 / Radius * (e.Y - CFrame.HotSpot.Y))
+                    OffsetA = (1 / Radius * (e.Y - GrabbedFrame.HotSpot.Y))
                     ' Sideways distance is divided again by a tenth of Radius: with Radius 100, 10
                     ' pixels gives 0.1 along the axis but 0.01 sideways. Only the top blade floors
                     ' these at 0.
-                    OffsetMovementB = (1 / Radius * (e.X - CFrame.HotSpot.X)) / FixedOffsetA
-                    OffsetMovementA = -(1 / Radius * (e.X - CFrame.HotSpot.X)) / FixedOffsetA
+                    OffsetMovementB = (1 / Radius * (e.X - GrabbedFrame.HotSpot.X)) / FixedOffsetA
+                    OffsetMovementA = -(1 / Radius * (e.X - GrabbedFrame.HotSpot.X)) / FixedOffsetA
                     If OffsetMovementB < 0 Then OffsetMovementB = 0
                     If OffsetMovementA < 0 Then OffsetMovementA = 0
-                ElseIf CFrame.Index = 1 Then 'Right
-                    OffsetA = (1 / Radius * (e.X - CFrame.HotSpot.X)) * -1
-                    OffsetMovementB = (1 / Radius * (e.Y - CFrame.HotSpot.Y)) / FixedOffsetA
-                    OffsetMovementA = -(1 / Radius * (e.Y - CFrame.HotSpot.Y)) / FixedOffsetA
-                ElseIf CFrame.Index = 2 Then 'Bottom
-                    OffsetA = (1 / Radius * (e.Y - CFrame.HotSpot.Y)) * -1
-                    OffsetMovementA = (1 / Radius * (e.X - CFrame.HotSpot.X)) / FixedOffsetA
-                    OffsetMovementB = -(1 / Radius * (e.X - CFrame.HotSpot.X)) / FixedOffsetA
-                ElseIf CFrame.Index = 3 Then 'Left
-                    OffsetA = (1 / Radius * (e.X - CFrame.HotSpot.X))
-                    OffsetMovementA = (1 / Radius * (e.Y - CFrame.HotSpot.Y)) / FixedOffsetA
-                    OffsetMovementB = -(1 / Radius * (e.Y - CFrame.HotSpot.Y)) / FixedOffsetA
+                ElseIf GrabbedFrame.Index = 1 Then 'Right
+                    OffsetA = (1 / Radius * (e.X - GrabbedFrame.HotSpot.X)) * -1
+                    OffsetMovementB = (1 / Radius * (e.Y - GrabbedFrame.HotSpot.Y)) / FixedOffsetA
+                    OffsetMovementA = -(1 / Radius * (e.Y - GrabbedFrame.HotSpot.Y)) / FixedOffsetA
+                ElseIf GrabbedFrame.Index = 2 Then 'Bottom
+                    OffsetA = (1 / Radius * (e.Y - GrabbedFrame.HotSpot.Y)) * -1
+                    OffsetMovementA = (1 / Radius * (e.X - GrabbedFrame.HotSpot.X)) / FixedOffsetA
+                    OffsetMovementB = -(1 / Radius * (e.X - GrabbedFrame.HotSpot.X)) / FixedOffsetA
+                ElseIf GrabbedFrame.Index = 3 Then 'Left
+                    OffsetA = (1 / Radius * (e.X - GrabbedFrame.HotSpot.X))
+                    OffsetMovementA = (1 / Radius * (e.Y - GrabbedFrame.HotSpot.Y)) / FixedOffsetA
+                    OffsetMovementB = -(1 / Radius * (e.Y - GrabbedFrame.HotSpot.Y)) / FixedOffsetA
                 End If
 
                 ' Offsets are measured from the grab point as last painted and added again on each
                 ' move event. In barn-door mode the tilt terms are ignored and B ends equal to A,
                 ' so the blade stays straight; the B setter may lower A first.
                 If BarnDoors Then
-                    CFrame.A += OffsetA
-                    CFrame.B += OffsetA
-                    CFrame.B = CFrame.A
+                    GrabbedFrame.A += OffsetA
+                    GrabbedFrame.B += OffsetA
+                    GrabbedFrame.B = GrabbedFrame.A
                 Else
-                    CFrame.A += (OffsetA + OffsetMovementA)
-                    CFrame.B += (OffsetA + OffsetMovementB)
+                    GrabbedFrame.A += (OffsetA + OffsetMovementA)
+                    GrabbedFrame.B += (OffsetA + OffsetMovementB)
                 End If
 
                 Invalidate()
-                RaiseEvent UserChangeFrame(Me, CFrame, CFrame.Index)
+                RaiseEvent UserChangeFrame(Me, GrabbedFrame, GrabbedFrame.Index)
             End If
 
 
