@@ -16,7 +16,7 @@ Public Class MultiValueFader
     ''' </summary>
     Dim _MemoValue As New List(Of Single)
     Dim _LowestValue As Single = 0
-    Dim _HighstValue As Single = 0
+    Dim _HighestValue As Single = 0
 
     Dim RulerRect As Rectangle
     ''' <summary>
@@ -133,7 +133,7 @@ Public Class MultiValueFader
         Return Me._LowestValue
     End Function
     Public Function GetRangeHigh() As Single
-        Return Me._HighstValue
+        Return Me._HighestValue
     End Function
     Dim _HighlightColor As Color = SystemColors.Highlight
 
@@ -242,22 +242,22 @@ Public Class MultiValueFader
         If Me._Objects IsNot Nothing Then
             ' Starting high at Min and low at Max lets the first value replace both. When no value
             ' can be read, low stays at Max and high at Min.
-            _HighstValue = _Min
+            _HighestValue = _Min
             _LowestValue = _Max
             _MemoValue = New List(Of Single)
             ' SetDeltaValues reads this list by object position, so each object must add exactly
             ' one entry.
-            For Each [Object] In Me._Objects
-                Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+            For Each Item In Me._Objects
+                Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
                 If Prop IsNot Nothing AndAlso Prop.PropertyType.IsValueType Then
 
                     ' Only value-type properties are read, and the value must convert to
                     ' Single.
-                    Dim val As Single = Prop.GetValue([Object])
+                    Dim val As Single = Prop.GetValue(Item)
                     _MemoValue.Add(val)
 
-                    If val > _HighstValue Then
-                        _HighstValue = val
+                    If val > _HighestValue Then
+                        _HighestValue = val
                     End If
                     If val < _LowestValue Then
                         _LowestValue = val
@@ -272,11 +272,11 @@ Public Class MultiValueFader
 
 
             ' The range bounds are clamped to Min..Max, but the stored values themselves are not.
-            If _HighstValue > _Max Then
-                _HighstValue = _Max
+            If _HighestValue > _Max Then
+                _HighestValue = _Max
             End If
-            If _HighstValue < _Min Then
-                _HighstValue = _Min
+            If _HighestValue < _Min Then
+                _HighestValue = _Min
             End If
             If _LowestValue > _Max Then
                 _LowestValue = _Max
@@ -292,27 +292,27 @@ Public Class MultiValueFader
             Dim ControlPixel As Integer = 0
             Dim MousePixel As Integer = 0
 
-            Dim TrashcanPoint As Point = _MouseDelta
-            If Absolut Then TrashcanPoint = _MouseAbsolut
+            Dim MousePoint As Point = _MouseDelta
+            If Absolut Then MousePoint = _MouseAbsolut
 
 
-            Dim TrashcanOffset As Integer = 0
+            Dim RulerOffset As Integer = 0
             ' RulerRect is only set while painting, so these mappings use the geometry of the last
             ' paint.
             If _Orientation = Orientation.Vertical Then
                 ControlPixel = RulerRect.Height
-                MousePixel = TrashcanPoint.Y
-                TrashcanOffset = RulerRect.Top
+                MousePixel = MousePoint.Y
+                RulerOffset = RulerRect.Top
             End If
             If _Orientation = Orientation.Horizontal Then
                 ControlPixel = RulerRect.Width
-                MousePixel = TrashcanPoint.X
-                TrashcanOffset = RulerRect.Left
+                MousePixel = MousePoint.X
+                RulerOffset = RulerRect.Left
             End If
 
             ' Maps a pixel to a value. With Min 0, Max 1, a ruler top of 10 and a height of 100,
             ' mouse Y 30 gives 0.2, which the vertical flip below turns into 0.8.
-            Dim newValue As Single = (_Max - _Min) / ControlPixel * (MousePixel - TrashcanOffset) + _Min
+            Dim newValue As Single = (_Max - _Min) / ControlPixel * (MousePixel - RulerOffset) + _Min
 
             If newValue < _Min Then newValue = _Min
             If newValue > _Max Then newValue = _Max
@@ -336,21 +336,21 @@ Public Class MultiValueFader
         Dim ControlPixel As Integer = 0
         Dim MousePixel As Integer = 0
 
-        Dim TrashcanPoint As Point = _MouseAbsolut
+        Dim MousePoint As Point = _MouseAbsolut
 
-        Dim TrashcanOffset As Integer = 0
+        Dim RulerOffset As Integer = 0
         If _Orientation = Orientation.Vertical Then
             ControlPixel = RulerRect.Height
-            MousePixel = Me.Height - TrashcanPoint.Y
-            TrashcanOffset = RulerRect.Top
+            MousePixel = Me.Height - MousePoint.Y
+            RulerOffset = RulerRect.Top
         End If
         If _Orientation = Orientation.Horizontal Then
             ControlPixel = RulerRect.Width
-            MousePixel = TrashcanPoint.X
-            TrashcanOffset = RulerRect.Left
+            MousePixel = MousePoint.X
+            RulerOffset = RulerRect.Left
         End If
 
-        Dim newValue As Single = (_Max - _Min) / ControlPixel * (MousePixel - TrashcanOffset) + _Min
+        Dim newValue As Single = (_Max - _Min) / ControlPixel * (MousePixel - RulerOffset) + _Min
 
         ' The low handle is drawn half a knob width outside the low end of the range. This
         ' converts that half width from pixels to value units and adds it back, so the value under
@@ -365,24 +365,24 @@ Public Class MultiValueFader
         _LowestValue = newValue
         ' Dragging the low handle past the high end pushes the high end along with it, so low
         ' never exceeds high.
-        If _LowestValue > _HighstValue Then _HighstValue = _LowestValue
+        If _LowestValue > _HighestValue Then _HighestValue = _LowestValue
 
         ' The two handles spread the values evenly in array order, whatever the earlier order of
         ' the values. With 5 objects, low 0.2 and high 0.6, the step is 0.1 and the values become
         ' 0.2, 0.3, 0.4, 0.5 and 0.6. This code is only reached with at least 2 objects, because
         ' the handle ID is only set when Count >= 2, so Count - 1 is never zero here.
-        Dim DeltaRange As Single = (_HighstValue - _LowestValue) / (Me._Objects.Count - 1)
+        Dim DeltaRange As Single = (_HighestValue - _LowestValue) / (Me._Objects.Count - 1)
 
-        For Iterator = 0 To Me._Objects.Count - 1
-            Dim [Object] = Me._Objects(Iterator)
+        For Index = 0 To Me._Objects.Count - 1
+            Dim Item = Me._Objects(Index)
 
-            Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+            Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
             If Prop IsNot Nothing Then
 
-                Dim newRangeValue As Single = (Iterator * DeltaRange) + _LowestValue
+                Dim newRangeValue As Single = (Index * DeltaRange) + _LowestValue
 
                 ' SetValue passes a boxed Single, so the property must accept a Single value.
-                Prop.SetValue([Object], newRangeValue)
+                Prop.SetValue(Item, newRangeValue)
 
             End If
         Next
@@ -392,21 +392,21 @@ Public Class MultiValueFader
         Dim ControlPixel As Integer = 0
         Dim MousePixel As Integer = 0
 
-        Dim TrashcanPoint As Point = _MouseAbsolut
+        Dim MousePoint As Point = _MouseAbsolut
 
-        Dim TrashcanOffset As Integer = 0
+        Dim RulerOffset As Integer = 0
         If _Orientation = Orientation.Vertical Then
             ControlPixel = RulerRect.Height
-            MousePixel = Me.Height - TrashcanPoint.Y
-            TrashcanOffset = RulerRect.Top
+            MousePixel = Me.Height - MousePoint.Y
+            RulerOffset = RulerRect.Top
         End If
         If _Orientation = Orientation.Horizontal Then
             ControlPixel = RulerRect.Width
-            MousePixel = TrashcanPoint.X
-            TrashcanOffset = RulerRect.Left
+            MousePixel = MousePoint.X
+            RulerOffset = RulerRect.Left
         End If
 
-        Dim newValue As Single = (_Max - _Min) / ControlPixel * (MousePixel - TrashcanOffset) + _Min
+        Dim newValue As Single = (_Max - _Min) / ControlPixel * (MousePixel - RulerOffset) + _Min
 
         ' The high handle sits half a knob width beyond the high end, so that half width is
         ' subtracted here.
@@ -417,22 +417,22 @@ Public Class MultiValueFader
         If newValue > _Max Then newValue = _Max
         If newValue < _Min Then newValue = _Min
 
-        _HighstValue = newValue
+        _HighestValue = newValue
         ' Dragging the high handle below the low end pushes the low end down with it.
-        If _HighstValue < _LowestValue Then _LowestValue = _HighstValue
+        If _HighestValue < _LowestValue Then _LowestValue = _HighestValue
 
-        Dim DeltaRange As Single = (_HighstValue - _LowestValue) / (Me._Objects.Count - 1)
+        Dim DeltaRange As Single = (_HighestValue - _LowestValue) / (Me._Objects.Count - 1)
 
-        For Iterator = 0 To Me._Objects.Count - 1
-            Dim [Object] = Me._Objects(Iterator)
+        For Index = 0 To Me._Objects.Count - 1
+            Dim Item = Me._Objects(Index)
 
-            Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+            Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
             If Prop IsNot Nothing Then
 
                 ' Same even spread as in ChangeMinRange, anchored at the new high end.
-                Dim newRangeValue As Single = (Iterator * DeltaRange) + _LowestValue
+                Dim newRangeValue As Single = (Index * DeltaRange) + _LowestValue
 
-                Prop.SetValue([Object], newRangeValue)
+                Prop.SetValue(Item, newRangeValue)
 
             End If
         Next
@@ -440,15 +440,15 @@ Public Class MultiValueFader
     Private Sub SetAbsolutValues(ByVal valueNew As Single)
 
         ' Every object gets the same value, so low and high both end up at that value.
-        _HighstValue = _Min
+        _HighestValue = _Min
         _LowestValue = _Max
-        For Each [Object] In Me._Objects
-            Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+        For Each Item In Me._Objects
+            Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
             If Not Prop Is Nothing Then
-                Prop.SetValue([Object], valueNew)
+                Prop.SetValue(Item, valueNew)
 
-                If valueNew > _HighstValue Then
-                    _HighstValue = valueNew
+                If valueNew > _HighestValue Then
+                    _HighestValue = valueNew
                 End If
                 If valueNew < _LowestValue Then
                     _LowestValue = valueNew
@@ -459,7 +459,7 @@ Public Class MultiValueFader
 
     End Sub
     Private Sub SetDeltaValues(ByVal pxMouseDelta As Integer)
-        _HighstValue = _Min
+        _HighestValue = _Min
         _LowestValue = _Max
 
         Dim pixelnum As Integer = RulerRect.Width
@@ -471,21 +471,21 @@ Public Class MultiValueFader
         ' px drag, the shift is +2.0.
         Dim deltaValue As Single = (_Max - _Min) / pixelnum * pxMouseDelta
 
-        For Iterator = 0 To Me._Objects.Count - 1
-            Dim [Object] = Me._Objects(Iterator)
-            Dim newValue As Single = _MemoValue(Iterator) + deltaValue
+        For Index = 0 To Me._Objects.Count - 1
+            Dim Item = Me._Objects(Index)
+            Dim newValue As Single = _MemoValue(Index) + deltaValue
             ' Each value is clamped on its own. Values that reach a limit stop there while the
             ' others keep moving, so the gaps between values can close up.
             If newValue < _Min Then newValue = _Min
             If newValue > _Max Then newValue = _Max
 
-            Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+            Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
             If Prop IsNot Nothing AndAlso Prop.PropertyType.IsValueType Then
 
-                Prop.SetValue([Object], newValue)
+                Prop.SetValue(Item, newValue)
 
-                If newValue > _HighstValue Then
-                    _HighstValue = newValue
+                If newValue > _HighestValue Then
+                    _HighestValue = newValue
                 End If
                 If newValue < _LowestValue Then
                     _LowestValue = newValue
@@ -535,7 +535,7 @@ Public Class MultiValueFader
             ' Horizontal mapping. With a left edge of 10, a width of 100, Min 0 and Max 1, a value
             ' of 0.25 lands at x 35.
             Dim rangeLowPosition As Integer = RulerRect.Width / DeltaValue * (_LowestValue - _Min) + RulerRect.Left
-            Dim rangeHighPosition As Single = RulerRect.Width / DeltaValue * (_HighstValue - _Min) + RulerRect.Left
+            Dim rangeHighPosition As Single = RulerRect.Width / DeltaValue * (_HighestValue - _Min) + RulerRect.Left
 
             Dim fillRect As New Rectangle(rangeLowPosition, RulerRect.Y, rangeHighPosition - rangeLowPosition, RulerRect.Height)
 
@@ -560,11 +560,11 @@ Public Class MultiValueFader
                 e.Graphics.FillRectangle(FillBrush, fillRect)
                 e.Graphics.ResetClip()
 
-                For Each [Object] In Me._Objects
-                    Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+                For Each Item In Me._Objects
+                    Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
                     If Not Prop Is Nothing Then
 
-                        Dim val As Single = Prop.GetValue([Object])
+                        Dim val As Single = Prop.GetValue(Item)
 
                         Dim xPosition As Single = RulerRect.Width / DeltaValue * (val - _Min) + RulerRect.Left
 
@@ -625,7 +625,7 @@ Public Class MultiValueFader
             ' Vertical mapping with Max at the top. With a top of 10, a height of 100, Min 0 and
             ' Max 1, a value of 0.25 lands at y 85.
             Dim rangeLowPosition As Integer = RulerRect.Height - RulerRect.Height / DeltaValue * (_LowestValue - _Min) + RulerRect.Top
-            Dim rangeHighPosition As Single = RulerRect.Height - RulerRect.Height / DeltaValue * (_HighstValue - _Min) + RulerRect.Top
+            Dim rangeHighPosition As Single = RulerRect.Height - RulerRect.Height / DeltaValue * (_HighestValue - _Min) + RulerRect.Top
 
             Dim fillRect As New Rectangle(RulerRect.X, rangeHighPosition, RulerRect.Width, rangeLowPosition - rangeHighPosition)
 
@@ -648,11 +648,11 @@ Public Class MultiValueFader
                 e.Graphics.FillRectangle(FillBrush, fillRect)
                 e.Graphics.ResetClip()
 
-                For Each [Object] In Me._Objects
-                    Dim Prop As Reflection.PropertyInfo = [Object].GetType.GetProperty(Me._DisplayProperty)
+                For Each Item In Me._Objects
+                    Dim Prop As Reflection.PropertyInfo = Item.GetType.GetProperty(Me._DisplayProperty)
                     If Not Prop Is Nothing Then
 
-                        Dim val As Single = Prop.GetValue([Object])
+                        Dim val As Single = Prop.GetValue(Item)
 
                         Dim yPosition As Single = RulerRect.Height - RulerRect.Height / DeltaValue * (val - _Min) + RulerRect.Top
 
@@ -794,7 +794,7 @@ Public Class MultiValueFader
                     Dim rangeLowPosition As Integer = RulerRect.Width / (_Max - _Min) * (_LowestValue - _Min) + RulerRect.Left - bounds.Width / 2
                     RangePoints(0) = New Point(rangeLowPosition, bounds.Top + bounds.Height / 2)
 
-                    Dim rangeHighPosition As Integer = RulerRect.Width / (_Max - _Min) * (_HighstValue - _Min) + RulerRect.Left + bounds.Width / 2
+                    Dim rangeHighPosition As Integer = RulerRect.Width / (_Max - _Min) * (_HighestValue - _Min) + RulerRect.Left + bounds.Width / 2
                     RangePoints(1) = New Point(rangeHighPosition, bounds.Top + bounds.Height / 2)
 
 
@@ -810,7 +810,7 @@ Public Class MultiValueFader
                     Dim rangeLowPosition As Integer = Me.Height - (RulerRect.Height / (_Max - _Min) * (_LowestValue - _Min) + RulerRect.Top - bounds.Height / 2)
                     RangePoints(0) = New Point(bounds.Left + bounds.Width / 2, rangeLowPosition)
 
-                    Dim rangeHighPosition As Integer = Me.Height - (RulerRect.Height / (_Max - _Min) * (_HighstValue - _Min) + RulerRect.Top + bounds.Height / 2)
+                    Dim rangeHighPosition As Integer = Me.Height - (RulerRect.Height / (_Max - _Min) * (_HighestValue - _Min) + RulerRect.Top + bounds.Height / 2)
                     RangePoints(1) = New Point(bounds.Left + bounds.Width / 2, rangeHighPosition)
 
                     Dim PickerRect0 As New Drawing.Rectangle(RangePoints(0).X - pickerRadius, rangeLowPosition - pickerRadius, 2 * pickerRadius, 2 * pickerRadius)

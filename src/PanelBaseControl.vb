@@ -7,7 +7,7 @@ Imports Globals
 Public Class PanelBaseControl
     Private OutlinePath As Drawing2D.GraphicsPath
 
-    Private Font1 As Drawing.Font
+    Private HeaderFont As Drawing.Font
 
 #Region "Rect"
     Private HeaderRect As Rectangle
@@ -30,7 +30,7 @@ Public Class PanelBaseControl
         CreateOutLinePath()
         CreateRects()
 
-        Font1 = New Font("Segoe UI", 9, FontStyle.Bold)
+        HeaderFont = New Font("Segoe UI", 9, FontStyle.Bold)
     End Sub
 
     Dim _ShowFooter As Boolean = True
@@ -74,8 +74,8 @@ Public Class PanelBaseControl
         ' absent.
         If Not Me._ShowHeader Then HeaderRect.Height = 0
 
-        Dim sizing As Integer = HeaderRect.Height - 8
-        IndicatorRect = New Rectangle(4, 5, sizing, sizing)
+        Dim IndicatorDiameter As Integer = HeaderRect.Height - 8
+        IndicatorRect = New Rectangle(4, 5, IndicatorDiameter, IndicatorDiameter)
         ' A hidden footer becomes a zero-height rectangle at the bottom edge.
         FooterRect = New Rectangle(rOutline.X, rOutline.Bottom - If(Me._ShowFooter, Me._FooterHeight, 0), rOutline.Width, If(Me._ShowFooter, Me._FooterHeight, 0))
         ' Worked numbers for 423x258 with defaults: header 0..32, footer top 258-30=228, content

@@ -19,7 +19,7 @@ Public Class ProgrammerBaseControl
 
         Me.CreateOutLinePath()
         Me.CreateRects()
-        Me.Font1 = New Font("Segoe UI", 9.0, FontStyle.Bold)
+        Me.HeaderFont = New Font("Segoe UI", 9.0, FontStyle.Bold)
         Me.ButtonFont = New Font("Segoe UI", 8.0, FontStyle.Regular)
         Me.ButtonTextFormat = New StringFormat()
         Me.ButtonTextFormat.Alignment = StringAlignment.Center
@@ -30,7 +30,7 @@ Public Class ProgrammerBaseControl
         Me.Buttons.Add(New TProgrammerFaderButton("Open"))
     End Sub
 
-#Region "Propietes"
+#Region "Properties"
 
 
     Enum IndicatorStateEnum
@@ -56,7 +56,7 @@ Public Class ProgrammerBaseControl
     End Property
 
     Private OutlinePath As GraphicsPath
-    Private Font1, ButtonFont As Font
+    Private HeaderFont, ButtonFont As Font
     Private ButtonTextFormat As StringFormat
     Private HeaderRect, FooterRect, IndicatorRect As Rectangle
     Public ContentRectangle As Rectangle
@@ -160,7 +160,7 @@ Public Class ProgrammerBaseControl
 
 
 
-#Region "Public Functions: DRawing, Create"
+#Region "Drawing and layout"
 
     Private Sub CreateOutLinePath()
         ' One pixel is taken off each size so the outline stroke stays inside the client area.
@@ -205,10 +205,10 @@ Public Class ProgrammerBaseControl
         Dim Brush As New LinearGradientBrush(HeaderRect, SystemColors.Control, SystemColors.ControlDark, LinearGradientMode.Vertical)
 
         Dim PenRect As Rectangle = Rectangle.Inflate(HeaderRect, -1, -1)
-        Dim Pen2 As New LinearGradientBrush(HeaderRect, SystemColors.ControlLightLight, SystemColors.ControlDark, LinearGradientMode.Vertical)
+        Dim BorderBrush As New LinearGradientBrush(HeaderRect, SystemColors.ControlLightLight, SystemColors.ControlDark, LinearGradientMode.Vertical)
         Dim HeaderPath2 As GraphicsPath = RoundedRectangle.Create(PenRect, 4, RoundedRectangle.RectangleCorners.TopLeft Or RoundedRectangle.RectangleCorners.TopRight)
         g.FillPath(Brush, HeaderPath)
-        g.DrawPath(New Pen(Pen2), HeaderPath2)
+        g.DrawPath(New Pen(BorderBrush), HeaderPath2)
         Dim D As Single = 20.0F
         ' An offset of 20 clears the lamp (4+12=16); without the lamp the text moves in to 5.
         If Me._ShowIndicator = False Then
@@ -217,11 +217,11 @@ Public Class ProgrammerBaseControl
         If Me.Enabled = True Then
             ' Text is drawn black one pixel higher first, then in colour, giving an embossed look;
             ' the same is done for button text.
-            g.DrawString(Me.Description, Me.Font1, Brushes.Black, New PointF(HeaderRect.X + D, HeaderRect.Y + 1))
-            g.DrawString(Me.Description, Me.Font1, SystemBrushes.ControlText, New PointF(HeaderRect.X + D, HeaderRect.Y + 2))
+            g.DrawString(Me.Description, Me.HeaderFont, Brushes.Black, New PointF(HeaderRect.X + D, HeaderRect.Y + 1))
+            g.DrawString(Me.Description, Me.HeaderFont, SystemBrushes.ControlText, New PointF(HeaderRect.X + D, HeaderRect.Y + 2))
         Else
-            g.DrawString(Me.Description, Me.Font1, Brushes.Black, New PointF(HeaderRect.X + D, HeaderRect.Y + 1))
-            g.DrawString(Me.Description, Me.Font1, SystemBrushes.InactiveCaptionText, New PointF(HeaderRect.X + D, HeaderRect.Y + 2))
+            g.DrawString(Me.Description, Me.HeaderFont, Brushes.Black, New PointF(HeaderRect.X + D, HeaderRect.Y + 1))
+            g.DrawString(Me.Description, Me.HeaderFont, SystemBrushes.InactiveCaptionText, New PointF(HeaderRect.X + D, HeaderRect.Y + 2))
 
         End If
         If Me._ShowIndicator = True Then
@@ -234,11 +234,11 @@ Public Class ProgrammerBaseControl
             ' The glow ellipse is 3 px larger on each side. It fades from IndicatorColor at the
             ' centre to fully transparent at the edge.
             P.AddEllipse(Rectangle.Inflate(R, +3, 3))
-            Dim Brush3 As New PathGradientBrush(P)
-            Brush3.SurroundColors = New Color() {Color.FromArgb(0, Me.IndicatorColor)}
-            Brush3.CenterColor = Me.IndicatorColor
-            Brush3.FocusScales = New PointF(0.0F, 0.0F)
-            g.FillPath(Brush3, P)
+            Dim GlowBrush As New PathGradientBrush(P)
+            GlowBrush.SurroundColors = New Color() {Color.FromArgb(0, Me.IndicatorColor)}
+            GlowBrush.CenterColor = Me.IndicatorColor
+            GlowBrush.FocusScales = New PointF(0.0F, 0.0F)
+            g.FillPath(GlowBrush, P)
         End If
         g.FillEllipse(SystemBrushes.ControlDarkDark, R)
         ' Intermediate shows the glow and ring but no solid fill; only Highlight fills the lamp.
@@ -311,8 +311,8 @@ Public Class ProgrammerBaseControl
             P.AddPolygon(New Point() _
                 {New Point(R0.Left, R0.Top + (R0.Height / 4)), New Point(R0.Right, R0.Top + (R0.Height / 4)), New Point(R0.Left + (R0.Width / 2), R0.Bottom - (R0.Height / 4))})
             G.FillPath(SystemBrushes.ControlDarkDark, P)
-            Dim BRush As New LinearGradientBrush(R0, SystemColors.ControlDarkDark, SystemColors.ControlLightLight, LinearGradientMode.Vertical)
-            G.DrawPath(New Pen(BRush), P)
+            Dim ArrowBrush As New LinearGradientBrush(R0, SystemColors.ControlDarkDark, SystemColors.ControlLightLight, LinearGradientMode.Vertical)
+            G.DrawPath(New Pen(ArrowBrush), P)
         End If
         If Me.MouseOverButton Is btn Then
             G.DrawPath(SystemPens.Highlight, btn.Path)
@@ -345,8 +345,8 @@ Public Class ProgrammerBaseControl
         Me.HeaderRect = New Rectangle(R.X, R.Y, R.Width, HeaderHeight)
 
         ' 20-8 gives a 12 px lamp at (4,5), which fits inside the 20 px header.
-        Dim IndicatordDiameter As Integer = Me.HeaderRect.Height - 8
-        Me.IndicatorRect = New Rectangle(4, 5, IndicatordDiameter, IndicatordDiameter)
+        Dim IndicatorDiameter As Integer = Me.HeaderRect.Height - 8
+        Me.IndicatorRect = New Rectangle(4, 5, IndicatorDiameter, IndicatorDiameter)
 
         ' A hidden footer gets zero height, so ContentRectangle then reaches the bottom edge.
         Me.FooterRect = New Rectangle(R.X, R.Bottom - If(Me.ShowFooter, Me.FooterHeight, 0), R.Width, If(Me.ShowFooter, Me.FooterHeight, 0))
@@ -362,15 +362,15 @@ Public Class ProgrammerBaseControl
         Dim TotalRect As New Rectangle(Me.FooterRect.X, Me.FooterRect.Y, 20, Me.FooterRect.Height)
         Dim X As Integer = Me.FooterRect.X + 2
         For i As Integer = 0 To Buttons.Count - 1
-            Dim Fan As Integer = 50
+            Dim MoreSpace As Integer = 50
             Dim btn As TProgrammerFaderButton = Buttons(i)
             Dim HasMore As Boolean = False
             ' The last button needs no space kept for More, since no button can overflow after it.
-            If i = Buttons.Count - 1 Then Fan = 0
+            If i = Buttons.Count - 1 Then MoreSpace = 0
 
-            ' The fit test measures the button's width as it is set further down. Fan keeps 50 px
+            ' The fit test measures the button's width as it is set further down. MoreSpace keeps 50 px
             ' free for a More button behind this one.
-            If (X + TextRenderer.MeasureText(btn.Text, Me.ButtonFont).Width + 10 + If(btn.DropDown, Me.DropDownIconSize, 0) + Fan) > Me.FooterRect.Right Then
+            If (X + TextRenderer.MeasureText(btn.Text, Me.ButtonFont).Width + 10 + If(btn.DropDown, Me.DropDownIconSize, 0) + MoreSpace) > Me.FooterRect.Right Then
                 Me.MoreButton = New TProgrammerFaderButton("More")
                 Me.MoreButton.DropDown = True
                 HasMore = True
@@ -491,7 +491,7 @@ Public Class ProgrammerBaseControl
 
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
         MyBase.OnMouseUp(e)
-        Dim M As Boolean = False
+        Dim AnyWasDown As Boolean = False
         If Me.MouseOverRect(e.X, e.Y, Me.IndicatorRect) Then
             Me.OnIndicatorClick(Me, New EventArgs)
         End If
@@ -509,9 +509,9 @@ Public Class ProgrammerBaseControl
                 Me.OnButtonWasClicked(MouseOverButton, New EventArgs())
             End If
         End If
-        ' M records whether anything was pressed, so a single repaint clears all pressed looks.
+        ' AnyWasDown records whether anything was pressed, so a single repaint clears all pressed looks.
         For Each B As TProgrammerFaderButton In Me.Buttons
-            If B.Down Then M = True
+            If B.Down Then AnyWasDown = True
             B.Down = False
         Next
         Dim Pos As Point
@@ -526,12 +526,12 @@ Public Class ProgrammerBaseControl
                 Next
                 Me.MoreContextMenu.Show(Pos)
             End If
-            If Me.MoreButton.Down Then M = True
+            If Me.MoreButton.Down Then AnyWasDown = True
             Me.MoreButton.Down = False
         End If
 
 
-        If M Then Me.Invalidate()
+        If AnyWasDown Then Me.Invalidate()
     End Sub
     Protected Overrides Sub OnMouseLeave(e As EventArgs)
         MyBase.OnMouseLeave(e)
@@ -609,7 +609,7 @@ Public Class ProgrammerBaseControl
             Me.bgParID.SelectedIndex = value
         End Set
     End Property
-    Private Sub SnButtonGroup1_OnChangeSelectedIndex(Sender As Object, e As EventArgs) Handles bgParID.OnChangeSelectedIndex
+    Private Sub bgParID_OnChangeSelectedIndex(Sender As Object, e As EventArgs) Handles bgParID.OnChangeSelectedIndex
         Dim j As Integer = Me.bgParID.SelectedIndex
         ' This is the inverse of the SelectedParameterID mapping, so derived panels always receive
         ' the ID, not the index.
