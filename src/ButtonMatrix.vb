@@ -109,7 +109,7 @@ Imports System.Drawing.Drawing2D
     Public Property CornerColor() As Color = Color.Red
 #End Region
 
-#Region "Paint Storage"
+#Region "Painting"
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(e)
@@ -234,11 +234,11 @@ Imports System.Drawing.Drawing2D
             textbrush = Nothing
         End If
 
-        Dim _ForeColor As SolidBrush = SystemBrushes.ControlLightLight
-        If (btn.HighLighted = True) Then _ForeColor = SystemBrushes.Highlight
+        Dim NumberBrush As SolidBrush = SystemBrushes.ControlLightLight
+        If (btn.HighLighted = True) Then NumberBrush = SystemBrushes.Highlight
 
         ' Numbers are shown 1-based to match PaintCell.
-        If _ShowCellID Then g.DrawString((btn.CellIndex + 1).ToString, Me.Font, _ForeColor, pxX + 2, pxY + 2)
+        If _ShowCellID Then g.DrawString((btn.CellIndex + 1).ToString, Me.Font, NumberBrush, pxX + 2, pxY + 2)
 
         If btn.Enabled = False Then
             Dim path As GraphicsPath = Me.RoundedRectangle(rect, 8)
@@ -278,13 +278,13 @@ Imports System.Drawing.Drawing2D
 
 #End Region
 
-#Region "Mouse Overflow"
+#Region "Mouse handling"
 
     ''' <summary>
     ''' Press point and pressed button, kept for drag detection. A button is only stored in None
     ''' mode, so only that mode can start a drag.
     ''' </summary>
-    Private _MemPositon As Point
+    Private _MemPosition As Point
     Private _MemButton As ButtonGroupItem
     Private Sub ButtonMatrix_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         Dim pX As Int32 = e.X
@@ -293,7 +293,7 @@ Imports System.Drawing.Drawing2D
         RangeIn(pX, pY)
 
         _MemButton = Nothing
-        _MemPositon = e.Location
+        _MemPosition = e.Location
 
         Dim CellIndex As Int32 = GetCellIndex(pX, pY)
         Dim Button As ButtonGroupItem = GetButtonFromCellIndex(CellIndex)
@@ -323,7 +323,7 @@ Imports System.Drawing.Drawing2D
         Dim CellIndex As Int32 = GetCellIndex(pX, pY)
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            Dim deltalocationOffset As Point = e.Location - _MemPositon
+            Dim deltalocationOffset As Point = e.Location - _MemPosition
             ' A drag starts once the pointer moves more than 12 px on either axis from the press
             ' point. That move does not raise OnButtonMouseMove.
             If ((Math.Abs(deltalocationOffset.X) > 12) Or (Math.Abs(deltalocationOffset.Y) > 12)) AndAlso (_MemButton IsNot Nothing) Then

@@ -193,7 +193,7 @@ Public Class CategoryListView
             For i = 0 To GroupSortedList.Count - 1
                 Dim Item As CategoryListViewItem = GroupSortedList(i)
 
-                Dim G = RoundedRectangle.Create(Item.Rect, 4)
+                Dim TilePath = RoundedRectangle.Create(Item.Rect, 4)
                 Dim TxtColor = ForeColor
                 Dim SF As New StringFormat
                 SF.Alignment = StringAlignment.Near
@@ -208,16 +208,16 @@ Public Class CategoryListView
                 End If
 
                 If i = MouseOverItem Then
-                    .FillPath(SystemBrushes.ControlLight, G)
+                    .FillPath(SystemBrushes.ControlLight, TilePath)
                     TxtColor = Color.White
                 Else
 
                     Dim c1 = SystemColors.ControlDark
                     Dim c2 = Color.FromArgb(c1.R + 8, c1.G + 8, c1.B + 8)
-                    .FillPath(New SolidBrush(c2), G)
+                    .FillPath(New SolidBrush(c2), TilePath)
                 End If
                 ' Clip image, overlay and text band to the rounded tile.
-                .SetClip(G)
+                .SetClip(TilePath)
                 Dim ImageRect As New Rectangle(0, 0, 0, 0)
                 If Item.Image IsNot Nothing Then
                     ' Height of a 16:9 frame at the image's own width. For a 1600×1200 image that
@@ -232,20 +232,20 @@ Public Class CategoryListView
                 End If
                 If i <> MouseOverItem Then
                     ' Darken every tile except the hovered one.
-                    .FillPath(New SolidBrush(Color.FromArgb(50, Color.Black)), G)
+                    .FillPath(New SolidBrush(Color.FromArgb(50, Color.Black)), TilePath)
                 End If
-                Dim shadow = 5
+                Dim Inset = 5
                 ' 40 px dark bar at the tile bottom, with text in its lower 35 px, inset 5 px on
                 ' each side and ended with an ellipsis when too long.
-                Dim TextRect As Rectangle = New Rectangle(Item.Rect.X + shadow, Item.Rect.Bottom - 35, Item.Rect.Width - (shadow * 2), 35)
+                Dim TextRect As Rectangle = New Rectangle(Item.Rect.X + Inset, Item.Rect.Bottom - 35, Item.Rect.Width - (Inset * 2), 35)
                 .FillRectangle(SystemBrushes.ControlDarkDark, New Rectangle(Item.Rect.X, Item.Rect.Bottom - 40, Item.Rect.Width, 40))
                 .DrawString(Item.Text, Font, New SolidBrush(TxtColor), TextRect, SF)
                 ' Reset the clip before the outline so the border is not cut off at the tile edge.
                 .ResetClip()
                 If i = MouseOverItem Then
-                    .DrawPath(SystemPens.ControlLightLight, G)
+                    .DrawPath(SystemPens.ControlLightLight, TilePath)
                 Else
-                    .DrawPath(SystemPens.ControlDark, G)
+                    .DrawPath(SystemPens.ControlDark, TilePath)
                 End If
                 LastGroupName = Item.Group
             Next

@@ -96,12 +96,12 @@ Public Class CircleKnop
         ' Convert the current angle to radians
         Dim angleRad As Single = CSng((Math.PI - (Math.PI * Me.Angle) / 180.0))
         ' Get the center of the circle
-        Dim [center] As New Point(CInt(circleRect.X + circleRect.Width / 2.0), CInt(circleRect.Y + circleRect.Height / 2.0))
+        Dim center As New Point(CInt(circleRect.X + circleRect.Width / 2.0), CInt(circleRect.Y + circleRect.Height / 2.0))
         ' Get the location of the knop
-        Dim knopX As Integer = CInt([center].X + Math.Sin(angleRad) * (circleRect.Width / 2.0))
+        Dim knopX As Integer = CInt(center.X + Math.Sin(angleRad) * (circleRect.Width / 2.0))
         ' Both offsets use the width, so the path is a circle of radius Width/2 even when the
         ' control is not square.
-        Dim knopY As Integer = CInt([center].Y + Math.Cos(angleRad) * (circleRect.Width / 2.0))
+        Dim knopY As Integer = CInt(center.Y + Math.Cos(angleRad) * (circleRect.Width / 2.0))
         ' Return the knop's rectangle
         Return New Rectangle(CInt(knopX - Me.KnopSize.Width / 2.0), CInt(knopY - Me.KnopSize.Height / 2.0), Me.KnopSize.Width, Me.KnopSize.Height)
     End Function
@@ -152,8 +152,8 @@ Public Class CircleKnop
     Private Function GetAngle(ByVal MP As Point) As Single
 
         Dim circleRect As Rectangle = GetCircleRect()
-        Dim [center] As New Point(CInt(circleRect.X + circleRect.Width / 2.0), CInt(circleRect.Y + circleRect.Height / 2.0))
-        Dim relativeCenter As Point = MP - CType([center], Size)
+        Dim center As New Point(CInt(circleRect.X + circleRect.Width / 2.0), CInt(circleRect.Y + circleRect.Height / 2.0))
+        Dim relativeCenter As Point = MP - CType(center, Size)
         Dim Angle As Single
         If Hemisphere Then
             Angle = CSng(Math.Atan2(relativeCenter.X, relativeCenter.Y))

@@ -42,9 +42,9 @@ Public Class GradientPicker
     End Sub
 
     Private Function AddItem(Position As Single, Color As Color) As GradientItem
-        Dim Add As New GradientItem(Color, Position)
-        Gradient.Add(Add)
-        Return Add
+        Dim NewItem As New GradientItem(Color, Position)
+        Gradient.Add(NewItem)
+        Return NewItem
     End Function
 
     Private Sub DrawClickBtn(ByVal SelColor As Color, ByVal R As Rectangle, ByVal g As Graphics, ByVal Selected As Boolean)
@@ -53,8 +53,8 @@ Public Class GradientPicker
         Dim Button As New System.Drawing.Drawing2D.GraphicsPath
         ' A downward pointer: a flat top, straight sides to half height, then a tip at the bottom
         ' centre.
-        Dim Points1() As Point = {New Point(R.Left, R.Top), New Point(R.Right, R.Top), New Point(R.Right, R.Top + (R.Height / 2)), New Point(R.Left + (R.Width / 2), R.Bottom), New Point(R.Left, R.Top + (R.Height / 2)), New Point(R.Left, R.Top)}
-        Button.AddPolygon(Points1)
+        Dim Points() As Point = {New Point(R.Left, R.Top), New Point(R.Right, R.Top), New Point(R.Right, R.Top + (R.Height / 2)), New Point(R.Left + (R.Width / 2), R.Bottom), New Point(R.Left, R.Top + (R.Height / 2)), New Point(R.Left, R.Top)}
+        Button.AddPolygon(Points)
 
         'Body
 
@@ -69,10 +69,10 @@ Public Class GradientPicker
         End If
 
         ' Uses the width for the height too, so a 10-pixel button gets a 6x5 swatch near its top.
-        Dim RR As New Rectangle(R.Left + 2, R.Top + 2, R.Width - 4, R.Width - 5)
-        g.FillRectangle(New SolidBrush(SelColor), RR) 'fill in the middle with the actual color
-        RR.Inflate(New Size(-1, -1))
-        g.DrawRectangle(New Pen(Color.FromArgb(50, Color.Black)), RR)
+        Dim SwatchRect As New Rectangle(R.Left + 2, R.Top + 2, R.Width - 4, R.Width - 5)
+        g.FillRectangle(New SolidBrush(SelColor), SwatchRect) 'fill in the middle with the actual color
+        SwatchRect.Inflate(New Size(-1, -1))
+        g.DrawRectangle(New Pen(Color.FromArgb(50, Color.Black)), SwatchRect)
     End Sub
 
     Private Function GetButtonRect(Position As Single) As Rectangle

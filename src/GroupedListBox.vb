@@ -286,11 +286,11 @@ Public Class GroupedListBox
 
     End Sub
     Private Function GetItemButtonRect(itemRect As Rectangle) As Rectangle
-        Dim bWidth As Integer = 24
+        Dim ButtonSize As Integer = 24
         ' The division gives a Double that is rounded on assignment. With itemHeight 45, (45 - 24)
         ' / 2 = 10.5 becomes 10, so the 24 px button sits 10 px from the top and right.
-        Dim padding As Integer = (itemHeight - bWidth) / 2
-        Return New Rectangle(itemRect.Right - bWidth - padding, itemRect.Top + padding, bWidth, bWidth)
+        Dim padding As Integer = (itemHeight - ButtonSize) / 2
+        Return New Rectangle(itemRect.Right - ButtonSize - padding, itemRect.Top + padding, ButtonSize, ButtonSize)
     End Function
 
     Private Sub ThisMouseLeave(sender As Object, e As EventArgs)

@@ -522,8 +522,8 @@ Public Class InputLabel
 
         If _UnderlineValue Then
             Dim sizes2 As SizeF = e.Graphics.MeasureString(DrawValue, _ValueFont)
-            Dim Myp As New System.Drawing.Pen(PaintedColor)
-            Myp.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
+            Dim UnderlinePen As New System.Drawing.Pen(PaintedColor)
+            UnderlinePen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
             Dim PXStart As Single = 0
             If _ValAlignment = Windows.Forms.HorizontalAlignment.Left Then PXStart = 0
             If _ValAlignment = Windows.Forms.HorizontalAlignment.Right Then PXStart = r.Width - sizes2.Width
@@ -531,13 +531,13 @@ Public Class InputLabel
             PXStart += r.X
             ' The dotted line is drawn 2 px above the bottom edge, as wide as the drawn value
             ' text.
-            e.Graphics.DrawLine(Myp, PXStart, Height - 2, PXStart + sizes2.Width, Height - 2)
-            Myp.Dispose()
+            e.Graphics.DrawLine(UnderlinePen, PXStart, Height - 2, PXStart + sizes2.Width, Height - 2)
+            UnderlinePen.Dispose()
         End If
 
     End Sub
 
-#Region "controal loss lifetime"
+#Region "Input"
 
     Private Sub InputLabel_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDoubleClick
         ' This is raised before the AllowInputAfterDoubleClick check, so a handler can still turn
@@ -612,13 +612,13 @@ Public Class InputLabel
         ' increases the value, the left button uses Increment and the right button uses
         ' IncrementLarge.
         If (e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right) And AllowChangeValueMouseUpDown Then
-            Dim MyD = e.Location - MemPoint
+            Dim Delta = e.Location - MemPoint
             Dim OldValue = _Value
-            If MyD.Y < -3 Then
+            If Delta.Y < -3 Then
                 MemPoint = e.Location
                 If e.Button = Windows.Forms.MouseButtons.Left Then _Value += Me.Increment
                 If e.Button = Windows.Forms.MouseButtons.Right Then _Value += Me.IncrementLarge
-            ElseIf MyD.Y > 3 Then
+            ElseIf Delta.Y > 3 Then
                 MemPoint = e.Location
                 If e.Button = Windows.Forms.MouseButtons.Left Then _Value -= Me.Increment
                 If e.Button = Windows.Forms.MouseButtons.Right Then _Value -= Me.IncrementLarge

@@ -173,15 +173,15 @@ Public Class LayerGrid
             End If
         End If
     End Sub
-    Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DGV1.CellPainting
+    Private Sub DGV1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DGV1.CellPainting
         Dim BrushBack As New SolidBrush(e.CellStyle.BackColor)
         Dim BrushFore As New SolidBrush(e.CellStyle.ForeColor)
         Dim BrushLine As New SolidBrush(DGV1.GridColor)
         Dim GridPen As New Pen(BrushLine)
         ' Highlight colour is the cell back colour lightened and tinted blue, clamped at 255. For
         ' example, (200, 200, 200) becomes (208, 208, 218), while white stays white.
-        Dim PenLine As Color = Color.FromArgb(Math.Min(255, e.CellStyle.BackColor.R + 8), Math.Min(255, e.CellStyle.BackColor.G + 8), Math.Min(255, e.CellStyle.BackColor.B + 18))
-        Dim BrushHBack As New SolidBrush(PenLine)
+        Dim HighlightColor As Color = Color.FromArgb(Math.Min(255, e.CellStyle.BackColor.R + 8), Math.Min(255, e.CellStyle.BackColor.G + 8), Math.Min(255, e.CellStyle.BackColor.B + 18))
+        Dim BrushHBack As New SolidBrush(HighlightColor)
 
         e.Graphics.FillRectangle(BrushBack, e.CellBounds)
         e.Graphics.DrawLine(GridPen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)

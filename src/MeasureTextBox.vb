@@ -205,7 +205,7 @@ Public Class MeasureTextbox
 
     Private Function GetDefaultUnit() As String
         Dim res As String
-        If Globals.Measurement.CurrentSystem = Globals.MeasureSystem.metric Then
+        If Globals.Measurement.CurrentSystem = Globals.MeasureSystem.Metric Then
             res = _DefaultUnit_Metric
         Else
             res = _DefaultUnit_Imperial
@@ -228,7 +228,7 @@ Public Class MeasureTextbox
 
     Private Sub ClickOnUnit(sender As Object, e As EventArgs)
         Dim item As System.Windows.Forms.MenuItem = sender
-        If Globals.Measurement.CurrentSystem = Globals.MeasureSystem.imperial Then
+        If Globals.Measurement.CurrentSystem = Globals.MeasureSystem.Imperial Then
             ' Changes the unit for the current system only; the setter redisplays the value in it.
             DefaultUnit_Imperial = item.Text
         Else

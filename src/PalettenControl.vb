@@ -16,7 +16,7 @@ Partial Public Class PalettenControl
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
     End Sub
 
-#Region "Methodes"
+#Region "Methods"
     Public Property DrawColorCorner As Boolean
         Set(ByVal v As Boolean)
             'Transfer
@@ -60,14 +60,14 @@ Partial Public Class PalettenControl
     Private Sub FillDGV()
         ' Clear first so that repeated SetButtonList calls do not duplicate rows.
         DGV1.Rows.Clear()
-        For Each M As ButtonGroupItem In ButtonMatrix1.Items
+        For Each Item As ButtonGroupItem In ButtonMatrix1.Items
             Dim Idx As Integer = DGV1.Rows.Add
             Dim Row = DGV1.Rows.Item(Idx)
             ' The Ident column shows CellIndex plus one, so cell 0 appears as 1.
-            Row.Cells(0).Value = M.CellIndex + 1
-            Row.Cells(1).Value = M.Text
+            Row.Cells(0).Value = Item.CellIndex + 1
+            Row.Cells(1).Value = Item.Text
             ' The double-click handler reads the item back from Tag.
-            Row.Tag = M
+            Row.Tag = Item
         Next
     End Sub
 
@@ -146,12 +146,12 @@ Partial Public Class PalettenControl
     Private Sub DGV1_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV1.CellContentDoubleClick
         If DGV1.SelectedRows.Count > 0 Then
             ' MultiSelect is off, so at most one row is selected.
-            Dim M2 As ButtonGroupItem = DGV1.SelectedRows.Item(0).Tag
+            Dim Item As ButtonGroupItem = DGV1.SelectedRows.Item(0).Tag
             Dim pt = DGV1.PointToClient(MousePosition)
             ' A double-click in the list is passed on as a single left-button release on that
             ' item's cell, so the host handles it like a click in the grid. The coordinates are
             ' relative to the list, not the matrix.
-            RaiseEvent OnButtonMouseUp(Me, New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, pt.X, pt.Y, 0), M2.CellIndex)
+            RaiseEvent OnButtonMouseUp(Me, New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, pt.X, pt.Y, 0), Item.CellIndex)
         End If
     End Sub
 
@@ -159,10 +159,10 @@ Partial Public Class PalettenControl
         Dim Bounds As Rectangle = sender.ClientRectangle
         ' Shrinks the area by 2 pixels on each side, so 423x29 becomes 419x25 at offset 2,2.
         Bounds.Inflate(New System.Drawing.Size(-2, -2))
-        Dim SolidBrush1 As New System.Drawing.SolidBrush(System.Drawing.SystemColors.ControlDark)
-        e.Graphics.FillRectangle(SolidBrush1, Bounds)
+        Dim BackBrush As New System.Drawing.SolidBrush(System.Drawing.SystemColors.ControlDark)
+        e.Graphics.FillRectangle(BackBrush, Bounds)
         Globals.GDIHelper.GDITools.DrawInnerDropShadow(Color.FromArgb(128, 10, 10, 10), 5, Bounds, e.Graphics, Nothing)
-        SolidBrush1.Dispose()
+        BackBrush.Dispose()
     End Sub
 
 End Class

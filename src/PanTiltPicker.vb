@@ -54,39 +54,39 @@ Public Class PanTiltPicker
         Dim R As Rectangle = Me.ClientRectangle
         Dim G As Graphics = e.Graphics
         G.FillRectangle(SystemBrushes.ControlDark, R)
-        Dim XLines As Integer = 11
-        Dim p1 As New Pen(SystemBrushes.ControlLight)
-        Dim p2 As New Pen(SystemBrushes.ControlLightLight, 1)
+        Dim GridLines As Integer = 11
+        Dim GridPen As New Pen(SystemBrushes.ControlLight)
+        Dim CenterPen As New Pen(SystemBrushes.ControlLightLight, 1)
         ' 11 lines make 10 divisions, and the loops draw only the 9 inner ones. The step is
         ' rounded to whole pixels, e.g. 241/10 becomes 24.
-        Dim dx As Integer = R.Width / (XLines - 1)
+        Dim dx As Integer = R.Width / (GridLines - 1)
         Dim x As Integer = R.Left + dx
 
-        For i As Integer = 0 To XLines - 3
-            If (i + 1) = CInt((XLines - 1) / 2) Then
-                G.DrawLine(p2, x - 1, R.Top, x - 1, R.Bottom)
+        For i As Integer = 0 To GridLines - 3
+            If (i + 1) = CInt((GridLines - 1) / 2) Then
+                G.DrawLine(CenterPen, x - 1, R.Top, x - 1, R.Bottom)
             End If
-            G.DrawLine(p1, x, R.Top, x, R.Bottom)
+            G.DrawLine(GridPen, x, R.Top, x, R.Bottom)
             x += dx
         Next
-        dx = R.Height / (XLines - 1)
+        dx = R.Height / (GridLines - 1)
         x = R.Top + dx
-        For i As Integer = 0 To XLines - 3
-            If (i + 1) = CInt((XLines - 1) / 2) Then
-                G.DrawLine(p2, R.Left, x + 1, R.Right, x + 1)
+        For i As Integer = 0 To GridLines - 3
+            If (i + 1) = CInt((GridLines - 1) / 2) Then
+                G.DrawLine(CenterPen, R.Left, x + 1, R.Right, x + 1)
             End If
-            G.DrawLine(p1, R.Left, x, R.Right, x)
+            G.DrawLine(GridPen, R.Left, x, R.Right, x)
             x += dx
         Next
 
         GDIHelper.GDITools.DrawInnerDropShadow(Color.FromArgb(200, SystemColors.ControlDarkDark), 40, R, G)
 
 
-        For Each p3 As PointF In Points
-            DrawPoint(G, p3, R)
+        For Each Pt As PointF In Points
+            DrawPoint(G, Pt, R)
         Next
-        p1.Dispose()
-        p2.Dispose()
+        GridPen.Dispose()
+        CenterPen.Dispose()
 
     End Sub
 
@@ -125,34 +125,34 @@ Public Class PanTiltPicker
 
             Dim Delta As PointF = New PointF(e.X - MemPoint.X, e.Y - MemPoint.Y)
             MemPoint = e.Location
-            Dim ActuallPos As Point = Cursor.Position
+            Dim ActualPos As Point = Cursor.Position
 
             ' The control keeps mouse capture while a button is held, so moves outside arrive
             ' here. The cursor jumps back by one control size and MemPoint is resynced, so the
             ' jump is not counted and this move reports nothing.
             If e.X > Me.Width Then
-                ActuallPos.X -= Me.Width
-                Cursor.Position = ActuallPos
-                MemPoint = Me.PointToClient(ActuallPos)
+                ActualPos.X -= Me.Width
+                Cursor.Position = ActualPos
+                MemPoint = Me.PointToClient(ActualPos)
                 Return
             End If
             If e.X < 0 Then
-                ActuallPos.X += Me.Width
-                Cursor.Position = ActuallPos
-                MemPoint = Me.PointToClient(ActuallPos)
+                ActualPos.X += Me.Width
+                Cursor.Position = ActualPos
+                MemPoint = Me.PointToClient(ActualPos)
                 Return
             End If
 
             If e.Y > Me.Height Then
-                ActuallPos.Y -= Me.Height
-                Cursor.Position = ActuallPos
-                MemPoint = Me.PointToClient(ActuallPos)
+                ActualPos.Y -= Me.Height
+                Cursor.Position = ActualPos
+                MemPoint = Me.PointToClient(ActualPos)
                 Return
             End If
             If e.Y < 0 Then
-                ActuallPos.Y += Me.Height
-                Cursor.Position = ActuallPos
-                MemPoint = Me.PointToClient(ActuallPos)
+                ActualPos.Y += Me.Height
+                Cursor.Position = ActualPos
+                MemPoint = Me.PointToClient(ActualPos)
                 Return
             End If
             Delta = New PointF(Delta.X * FineFactor, Delta.Y * FineFactor)

@@ -2,7 +2,7 @@
 ''' Row of numbered toggle boxes packed against the right edge.
 ''' </summary>
 Public Class ParameterChooser
-    Private SmalFont As Font
+    Private SmallFont As Font
 
 #Region "Events"
     Public Event ParameterSelectChanged(sender As Object, ParameterID As Integer, selected As Boolean)
@@ -29,7 +29,7 @@ Public Class ParameterChooser
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
         Me.SetStyle(ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
-        SmalFont = New System.Drawing.Font(Me.Font.FontFamily, 6)
+        SmallFont = New System.Drawing.Font(Me.Font.FontFamily, 6)
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 
     End Sub
@@ -77,13 +77,13 @@ Public Class ParameterChooser
     Private Sub ParameterChooser_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' Each slot is the box plus a 6-pixel gap. For width 291 with 4 boxes of 8: slots at 235,
         ' 249, 263 and 277.
-        Dim bW As Single = Me._ButtonWidth + 6
-        Dim fT As Single = bW * Me._NumButton
+        Dim SlotWidth As Single = Me._ButtonWidth + 6
+        Dim TotalWidth As Single = SlotWidth * Me._NumButton
         For i As Int32 = 0 To _NumButton - 1
-            Dim x As Single = Me.Width - fT + i * bW
+            Dim x As Single = Me.Width - TotalWidth + i * SlotWidth
             ' Bounds are inclusive, and the loop returns on the first hit, so a shared edge goes
             ' to the lower index.
-            If e.X >= x And e.X <= x + bW Then
+            If e.X >= x And e.X <= x + SlotWidth Then
                 Me._SelectedArray(i) = Not Me._SelectedArray(i)
                 Dim OneSelected As Boolean = False
                 For a As Int32 = 0 To Me._SelectedArray.Count - 1
@@ -109,23 +109,23 @@ Public Class ParameterChooser
 
     Private Sub ParameterChooser_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' This layout must match ParameterChooser_MouseUp or clicks hit the wrong box.
-        Dim bW As Single = Me._ButtonWidth + 6
-        Dim fT As Single = bW * Me._NumButton
+        Dim SlotWidth As Single = Me._ButtonWidth + 6
+        Dim TotalWidth As Single = SlotWidth * Me._NumButton
         For i As Int32 = 0 To _NumButton - 1
-            Dim x As Single = Me.Width - fT + i * bW
+            Dim x As Single = Me.Width - TotalWidth + i * SlotWidth
             Dim Str As String = CStr(i + 1)
-            Dim Bounds As SizeF = e.Graphics.MeasureString(Str, SmalFont)
+            Dim Bounds As SizeF = e.Graphics.MeasureString(Str, SmallFont)
             Dim BColour As Color = Color.FromKnownColor(KnownColor.ControlLightLight)
             If Me._SelectedArray(i) Then BColour = Color.LightGreen
-            Dim stB As New SolidBrush(BColour)
-            e.Graphics.DrawString(Str, SmalFont, stB, x + Me._ButtonWidth / 2 - Bounds.Width / 2, 0)
+            Dim BoxBrush As New SolidBrush(BColour)
+            e.Graphics.DrawString(Str, SmallFont, BoxBrush, x + Me._ButtonWidth / 2 - Bounds.Width / 2, 0)
             If Me._SelectedArray(i) Then
-                e.Graphics.FillRectangle(stB, x, 9, Me._ButtonWidth, Me._ButtonWidth)
+                e.Graphics.FillRectangle(BoxBrush, x, 9, Me._ButtonWidth, Me._ButtonWidth)
             End If
             Using pen As New Pen(Color.FromKnownColor(KnownColor.ControlLightLight))
                 e.Graphics.DrawRectangle(pen, x, 9, Me._ButtonWidth, Me._ButtonWidth)
             End Using
-            stB.Dispose()
+            BoxBrush.Dispose()
 
         Next
 

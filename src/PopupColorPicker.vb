@@ -13,7 +13,7 @@ Public Class PopupColorPicker
     Private _SelectedColor As Color
 
     Public ModalForm As Form 
-    Dim WithEvents p As New ColorPickerDiagram
+    Dim WithEvents Diagram As New ColorPickerDiagram
 
     Public Property SelectedColor() As Color
         Get
@@ -32,8 +32,8 @@ Public Class PopupColorPicker
     ''' Runs on every mouse move over the chart, so OnColorChange fires continuously while the popup
     ''' is open, not once on close.
     ''' </summary>
-    Private Sub OnPickerMove(ByVal sender As Object, e As EventArgs) Handles p.PickMove
-        SelectedColor = p.PickedColor
+    Private Sub OnPickerMove(ByVal sender As Object, e As EventArgs) Handles Diagram.PickMove
+        SelectedColor = Diagram.PickedColor
         RaiseEvent OnColorChange(Me, New EventArgs())
     End Sub
 
@@ -42,9 +42,9 @@ Public Class PopupColorPicker
         ModalForm.Width = PopupWidth
         ModalForm.Height = PopupHeight
         ' Keeps the chart from picking while it is set up and the cursor is moved.
-        p.DontChange = True 
-        p.Width = PopupWidth
-        p.Height = PopupHeight
+        Diagram.DontChange = True 
+        Diagram.Width = PopupWidth
+        Diagram.Height = PopupHeight
         ' Left and Bottom are in the parent's coordinates, hence the conversion to screen before
         ' placing the form.
         Dim BottomPnt As New Point(Me.Left, Me.Bottom)
@@ -53,18 +53,18 @@ Public Class PopupColorPicker
         ModalForm.Top = BottomPnt.Y
         ModalForm.StartPosition = FormStartPosition.Manual
         ModalForm.FormBorderStyle = FormBorderStyle.None
-        ModalForm.Controls.Add(p)
-        p.Dock = DockStyle.Fill
-        Dim Pt As Point = p.ColorToPosition(SelectedColor)
+        ModalForm.Controls.Add(Diagram)
+        Diagram.Dock = DockStyle.Fill
+        Dim Pt As Point = Diagram.ColorToPosition(SelectedColor)
         MemMouse = Cursor.Position
         ' The chart fills the borderless form, so adding the form's screen origin lands the cursor
         ' on the current colour.
         Cursor.Position = New Point(Pt.X + BottomPnt.X, Pt.Y + BottomPnt.Y)
-        p.DontChange = False
+        Diagram.DontChange = False
         ' Blocks until a mouse-up on the chart sets DialogResult.
         ModalForm.ShowDialog()
         ' The chart is kept for the next popup, and the form is released.
-        ModalForm.Controls.Remove(p)
+        ModalForm.Controls.Remove(Diagram)
         ModalForm.Dispose()
         Cursor.Position = MemMouse
     End Sub
@@ -108,30 +108,30 @@ Public Class ColorPickerDiagram : Inherits PictureBox
     Public Function PositionToColor(MP As Point) As Color 
         Dim R As Color
         If MP.X < ColorPickerDiagram.GrayScaleArea Then
-            Dim M2 As Single = MP.Y / ColorPickerDiagram.PopupHeight
-            M2 = Clamp(M2, 0, 1)
+            Dim Level As Single = MP.Y / ColorPickerDiagram.PopupHeight
+            Level = Clamp(Level, 0, 1)
             ' Grey depends on Y only; e.g. Y 100 of 200 gives 0.5, so grey level 128.
-            R = Color.FromArgb(CInt(M2 * 255), CInt(M2 * 255), CInt(M2 * 255))
+            R = Color.FromArgb(CInt(Level * 255), CInt(Level * 255), CInt(Level * 255))
         Else
             ' E.g. X 159 gives (159-20)/279 ≈ 0.5 and Y 100 gives 100/199 ≈ 0.5.
-            Dim L As Single = (MP.X - ColorPickerDiagram.GrayScaleArea) / (ColorPickerDiagram.PopupWidth - 1 - ColorPickerDiagram.GrayScaleArea)
-            Dim M2 As Single = MP.Y / (ColorPickerDiagram.PopupHeight - 1)
-            L = Clamp(L, 0, 1)
-            M2 = Clamp(M2, 0, 1)
-            R = New HSLColor(L, 1, M2)
+            Dim Hue As Single = (MP.X - ColorPickerDiagram.GrayScaleArea) / (ColorPickerDiagram.PopupWidth - 1 - ColorPickerDiagram.GrayScaleArea)
+            Dim Level As Single = MP.Y / (ColorPickerDiagram.PopupHeight - 1)
+            Hue = Clamp(Hue, 0, 1)
+            Level = Clamp(Level, 0, 1)
+            R = New HSLColor(Hue, 1, Level)
         End If
         Return R
     End Function
     Public Function ColorToPosition(  Color As Color) As Point
         Dim Temp As New HSLColor(Color)
-        Dim P As Integer = CInt(ColorPickerDiagram.GrayScaleArea + Temp.Hue * (ColorPickerDiagram.PopupWidth - 1 - ColorPickerDiagram.GrayScaleArea))
+        Dim X As Integer = CInt(ColorPickerDiagram.GrayScaleArea + Temp.Hue * (ColorPickerDiagram.PopupWidth - 1 - ColorPickerDiagram.GrayScaleArea))
         Dim TempColor As Color = Temp
         ' Greys carry no usable hue, so they go to column 10, the middle of the strip.
         If (TempColor.R = TempColor.G And TempColor.B = TempColor.G) Then 
-            P = ColorPickerDiagram.GrayScaleArea \ 2
+            X = ColorPickerDiagram.GrayScaleArea \ 2
         End If
-        Dim M2 As Integer = CInt(Temp.Luminosity * (ColorPickerDiagram.PopupHeight - 1))
-        Return New Point(P, M2)
+        Dim Y As Integer = CInt(Temp.Luminosity * (ColorPickerDiagram.PopupHeight - 1))
+        Return New Point(X, Y)
     End Function
 
     Private Sub PB_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed

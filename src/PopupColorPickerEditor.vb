@@ -21,7 +21,7 @@ Public Class PopupColorPickerEditor
         End Set
     End Property
 
-    Private Sub LabelRed_AfterChangeValue(ByVal sender As Object) Handles edRed.AfterChangeValue
+    Private Sub edRed_AfterChangeValue(ByVal sender As Object) Handles edRed.AfterChangeValue
         ' Rebuilt from all three inputs; the three-component FromArgb always gives alpha 255.
         Dim NewColor = Color.FromArgb(CInt(edRed.Value), CInt(edGreen.Value), CInt(edBlue.Value))
         ' Assigning Picker.SelectedColor raises no event, so this cannot loop back into
@@ -31,14 +31,14 @@ Public Class PopupColorPickerEditor
         RaiseEvent OnChangeColor(Me, New EventArgs())
     End Sub
 
-    Private Sub LabelGreen_AfterChangeValue(ByVal sender As Object) Handles edGreen.AfterChangeValue
+    Private Sub edGreen_AfterChangeValue(ByVal sender As Object) Handles edGreen.AfterChangeValue
         Dim NewColor = Color.FromArgb(CInt(edRed.Value), CInt(edGreen.Value), CInt(edBlue.Value))
         Picker.SelectedColor = NewColor
         Me._SelectedColor = NewColor
         RaiseEvent OnChangeColor(Me, New EventArgs())
     End Sub
 
-    Private Sub LabelBlue_AfterChangeValue(ByVal sender As Object) Handles edBlue.AfterChangeValue
+    Private Sub edBlue_AfterChangeValue(ByVal sender As Object) Handles edBlue.AfterChangeValue
         Dim NewColor = Color.FromArgb(CInt(edRed.Value), CInt(edGreen.Value), CInt(edBlue.Value))
         Picker.SelectedColor = NewColor
         Me._SelectedColor = NewColor

@@ -47,7 +47,7 @@ Public Class ProgrammerColorPickerControl
         ' Maps the fader range 0–1 to 0–255 with alpha fixed at 255. CInt rounds half to even, so
         ' 0.5 gives 127.5, which becomes 128. FromArgb throws for components outside 0–255, so
         ' this relies on the faders' 0–1 range.
-        Dim COl As System.Drawing.Color = System.Drawing.Color.FromArgb(255, CInt(RedFader.Value * 255), CInt(GreenFader.Value * 255), CInt(BlueFader.Value * 255))
+        Dim Col As System.Drawing.Color = System.Drawing.Color.FromArgb(255, CInt(RedFader.Value * 255), CInt(GreenFader.Value * 255), CInt(BlueFader.Value * 255))
         Me.PopupColorPicker1.SelectedColor = Col
         Me.SelectedColor = Col
         ChangeSelectedColor(Me)

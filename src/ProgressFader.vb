@@ -247,7 +247,7 @@ Imports System.Drawing.Drawing2D
         Dim RulerHeight As Integer = 8
         Dim ThumbD As Integer = CR.Height - 2
         ' When disabled the halo alpha is zero, so the knob shows no glow.
-        Dim GInt As Single = IIf(Me.Enabled, GlowIntensity, 0)
+        Dim ShownGlow As Single = IIf(Me.Enabled, GlowIntensity, 0)
         g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
         ' RulerRectangle
@@ -316,15 +316,15 @@ Imports System.Drawing.Drawing2D
         ThumbPath.AddEllipse(ThumbRectangle)
         Dim ThumbBack As Drawing2D.PathGradientBrush = New PathGradientBrush(ThumbPath)
         ThumbBack.CenterPoint = New PointF(ThumbRectangle.X + ThumbRectangle.Width / 2, ThumbRectangle.Y + ThumbRectangle.Height / 2)
-        ' GInt is between 0 and 1, so the alpha stays within 0..255.
-        ThumbBack.CenterColor = Color.FromArgb(GInt * 255, HighlightColor)
+        ' ShownGlow is between 0 and 1, so the alpha stays within 0..255.
+        ThumbBack.CenterColor = Color.FromArgb(ShownGlow * 255, HighlightColor)
         ThumbBack.SurroundColors = New Color() {Color.FromArgb(0, HighlightColor)}
         ThumbBack.FocusScales = New PointF(0.0, 0.0)
 
         ' farb-blending des oberen ellipsen hintergrundes
         Dim CB2 As ColorBlend = New ColorBlend
         CB2.Positions = New Single() {0, 0.7, 1}
-        CB2.Colors = New Color() {Color.FromArgb(0, LuminanceColor(HighlightColor, 0.8)), Color.FromArgb(GInt * 255, HighlightColor), Color.FromArgb(GInt * 255, HighlightColor)}
+        CB2.Colors = New Color() {Color.FromArgb(0, LuminanceColor(HighlightColor, 0.8)), Color.FromArgb(ShownGlow * 255, HighlightColor), Color.FromArgb(ShownGlow * 255, HighlightColor)}
         ThumbBack.InterpolationColors = CB2
 
         ' rand des obereren ellipsen
@@ -350,7 +350,7 @@ Imports System.Drawing.Drawing2D
         g.DrawEllipse(New Pen(TickBrush, 1), ThInner)
 
         ' halo far für den ellipsenkopf
-        g.DrawEllipse(New Pen(Color.FromArgb(GInt * 255, HighlightColor), 1), ThInner)
+        g.DrawEllipse(New Pen(Color.FromArgb(ShownGlow * 255, HighlightColor), 1), ThInner)
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
@@ -446,33 +446,33 @@ Imports System.Drawing.Drawing2D
             ElseIf e.Button = System.Windows.Forms.MouseButtons.Right Then
                 Dim DeltaX As Integer = e.X - LastX
                 ' With the default 0..1 range, a 35 px move on a 349 px control adds about 0.1.
-                Dim VR As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue)
+                Dim Change As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue)
                 ' LastX moves on each event, so every delta is measured from the previous mouse
                 ' position rather than from the press.
                 LastX = e.X
-                Value += VR
+                Value += Change
                 Value = Math.Max(Value, MinValue)
                 Value = Math.Min(Value, MaxValue)
                 Invalidate()
                 OnScroll(New ScrollEventArgs(ScrollEventType.ThumbPosition, CInt(Value)))
                 RaiseEvent OnFaderChange(Me, True, e)
 
-                RaiseEvent OnDeltaChange(Me, CSng(VR))
+                RaiseEvent OnDeltaChange(Me, CSng(Change))
             End If
 
         Else
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 Dim DeltaX As Integer = e.X - LastX
 
-                Dim VR As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue)
+                Dim Change As Double = ((DeltaX) / ClientRectangle.Width) * (_MaxValue - _MinValue)
                 LastX = e.X
-                Value += VR
+                Value += Change
                 Value = Math.Max(Value, MinValue)
                 Value = Math.Min(Value, MaxValue)
                 Invalidate()
                 OnScroll(New ScrollEventArgs(ScrollEventType.ThumbPosition, CInt(Value)))
                 RaiseEvent OnFaderChange(Me, True, e)
-                RaiseEvent OnDeltaChange(Me, CSng(VR))
+                RaiseEvent OnDeltaChange(Me, CSng(Change))
             End If
         End If
 

@@ -9,7 +9,7 @@ Partial Public Class ProgressFaderDoubleFeature
     Dim GlowIntensity As Single = MinGlow
     Dim GlowIntensityTo As Single = MinGlow
     Dim Timer As Timer
-    Dim Timer2 As Timer
+    Dim ScrollTimer As Timer
 
     Public Event Scroll(ByVal sender As Object, ByVal e As List(Of ProgressFaderValueItem))
 
@@ -37,9 +37,9 @@ Partial Public Class ProgressFaderDoubleFeature
         Timer.Interval = 20
         AddHandler Timer.Tick, AddressOf Me.OnTimer
 
-        Timer2 = New Timer
-        Timer2.Interval = 20
-        AddHandler Timer2.Tick, AddressOf Me.OnTimer2
+        ScrollTimer = New Timer
+        ScrollTimer.Interval = 20
+        AddHandler ScrollTimer.Tick, AddressOf Me.OnScrollTimer
 
     End Sub
 
@@ -69,7 +69,7 @@ Partial Public Class ProgressFaderDoubleFeature
     ''' While the button is held, Scroll fires every 20 ms even if the mouse is still. It passes the
     ''' live internal list, not a copy.
     ''' </summary>
-    Private Sub OnTimer2(ByVal Sender As Object, ByVal e As EventArgs)
+    Private Sub OnScrollTimer(ByVal Sender As Object, ByVal e As EventArgs)
         RaiseEvent Scroll(Me, _lstValues)
     End Sub
 
@@ -131,7 +131,7 @@ Partial Public Class ProgressFaderDoubleFeature
         Timer.Enabled = True
 
 
-        Timer2.Enabled = True
+        ScrollTimer.Enabled = True
     End Sub
 
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -155,7 +155,7 @@ Partial Public Class ProgressFaderDoubleFeature
         ValueToMemValue()
 
         Timer.Enabled = True
-        Timer2.Enabled = False
+        ScrollTimer.Enabled = False
     End Sub
 
 #End Region
@@ -274,15 +274,15 @@ Partial Public Class ProgressFaderDoubleFeature
         Dim HighlightColor As Color = SystemColors.Highlight
         Dim KritischColor As Color = Color.Red
 
-        Dim MulideColor As Color = If(Me.Enabled, KritischColor, SystemColors.ControlDarkDark)
+        Dim OuterColor As Color = If(Me.Enabled, KritischColor, SystemColors.ControlDarkDark)
 
-        PaintRange(e, pathMuldeFader, rc_Outer, MulideColor)
+        PaintRange(e, pathMuldeFader, rc_Outer, OuterColor)
 
-        Dim kritColor As Color = If(Me.Enabled, HighlightColor, SystemColors.ControlDarkDark)
+        Dim InnerColor As Color = If(Me.Enabled, HighlightColor, SystemColors.ControlDarkDark)
 
         ' The intersection is painted after the union, so it covers it. Only the parts outside the
         ' overlap show in the red colour.
-        PaintRange(e, pathMuldeFader, rc_inner, kritColor)
+        PaintRange(e, pathMuldeFader, rc_inner, InnerColor)
 
 
         Dim penMuldeFader As New Drawing2D.LinearGradientBrush(Rectangle.Inflate(rc_Trough, 0, 1),

@@ -8,8 +8,7 @@ Public Class ShowPosition
     Dim Timecode As TTimeCode = New TTimeCode(0, TimeCodeResolution.FPS24)
     Dim AudioLevel_Left As Single = 0
     Dim AudioLevel_Right As Single = 0
-    Dim F1 As New Font("Segoe UI", 18, FontStyle.Regular)
-    Dim F2 As New Font("Segoe UI", 6, FontStyle.Bold)
+    Dim TimecodeFont As New Font("Segoe UI", 18, FontStyle.Regular)
     Sub New()
 
         ' This call is required by the designer.
@@ -80,10 +79,10 @@ Public Class ShowPosition
         Dim q As Point = p
         Dim n = 0
         For Each c As Char In Text
-            g.DrawString(c, F1, BrushArray(n), q)
+            g.DrawString(c, TimecodeFont, BrushArray(n), q)
             ' MeasureString includes padding, so subtracting 8 pixels tightens the spacing between
             ' characters.
-            q.X += (g.MeasureString(c, F1).Width - 8)
+            q.X += (g.MeasureString(c, TimecodeFont).Width - 8)
             n += 1
         Next
 

@@ -41,7 +41,7 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
 
     Private MDownPoint As Point = New Point(0, 0)
     Private MDown As Boolean = False
-    Private MLastP As Point = New Point(0, 0)
+    Private MLastPoint As Point = New Point(0, 0)
     Private _MoveIncrement As Single = 0.1F
 
     <Category("Data"), DefaultValue(0.1)> Public Property MoveIncrement() As Single
@@ -218,9 +218,9 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
         End If
     End Sub
 
-    Private Sub NumbericUpDownFormated_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
+    Private Sub SnNumericBox_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         MDownPoint = New Point(e.X, e.Y)
-        MLastP = MDownPoint
+        MLastPoint = MDownPoint
         ' The cursor stays hidden for the whole drag and comes back on mouse up.
         Windows.Forms.Cursor.Hide()
         MDown = True
@@ -229,12 +229,12 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
     ''' <summary>
     ''' Also ends the drag when the capture is lost and no mouse up comes.
     ''' </summary>
-    Private Sub NumbericUpDownFormated_MouseUp(sender As Object, e As EventArgs) Handles MyBase.MouseUp, MyBase.MouseCaptureChanged
+    Private Sub SnNumericBox_MouseUp(sender As Object, e As EventArgs) Handles MyBase.MouseUp, MyBase.MouseCaptureChanged
         If MDown Then Windows.Forms.Cursor.Show()
         MDown = False
     End Sub
 
-    Private Sub NumbericUpDownMove(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub SnNumericBox_MouseMove(ByVal Sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseMove
         Dim P As Point
 
         ' ReadOnly blocks dragging, as it does the buttons.
@@ -243,7 +243,7 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
             ' Dragging less than 5 px from the press point does nothing. Moving up steps the value
             ' up.
             If Math.Abs(P.Y - MDownPoint.Y) > 5 Then
-                If P.Y < MLastP.Y Then
+                If P.Y < MLastPoint.Y Then
                     ' Strict compare: a step that would land exactly on Maximum is refused.
                     If CSng(MyBase.Value) + MoveIncrement < CSng(Me.Maximum) Then
                         MyBase.Value = CDec(CSng(MyBase.Value) + MoveIncrement)
@@ -253,13 +253,13 @@ Public Class SnNumericBox : Inherits Windows.Forms.NumericUpDown
                         MyBase.Value = CDec(CSng(MyBase.Value) - MoveIncrement)
                     End If
                 End If
-                MLastP = P
+                MLastPoint = P
             End If
             ' After 50 px the cursor jumps back to the press point, so a drag can keep going
             ' without leaving the control.
             If Math.Abs(P.Y - MDownPoint.Y) > 50 Then
                 Windows.Forms.Cursor.Position = Me.PointToScreen(MDownPoint)
-                MLastP = MDownPoint
+                MLastPoint = MDownPoint
             End If
         End If
     End Sub

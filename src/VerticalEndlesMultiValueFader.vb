@@ -101,14 +101,14 @@ Public Class VerticalEndlesMultiValueFader
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseDown(e)
         memY = e.Y
-        qb = 0
+        MoveCount = 0
     End Sub
 
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
         ' Only every second move is handled, and only that one reaches the base MouseMove event.
-        qb += 1
-        If qb >= 2 Then
-            qb = 0
+        MoveCount += 1
+        If MoveCount >= 2 Then
+            MoveCount = 0
             MyBase.OnMouseMove(e)
             If e.Button = Windows.Forms.MouseButtons.Left Or e.Button = Windows.Forms.MouseButtons.Right Then
                 Dim Delta As Single = e.Y - memY
@@ -143,19 +143,19 @@ Public Class VerticalEndlesMultiValueFader
 
         MyBase.OnMouseWheel(e)
         ' Each wheel event moves 0.5 px whatever e.Delta is, and the grid does not move.
-        Dim mw As Single = 0.5F
-        Dim vv As Single = 0.0F
+        Dim WheelStep As Single = 0.5F
+        Dim Delta As Single = 0.0F
         If e.Delta > 0 Then
-            vv = -mw
+            Delta = -WheelStep
         Else
-            vv = mw
+            Delta = WheelStep
         End If
 
-        RaiseEvent ScrollFader(Me, vv * -1 / Me.Height)
+        RaiseEvent ScrollFader(Me, Delta * -1 / Me.Height)
         Me.Invalidate()
     End Sub
 
-    Dim qb As Integer = 0
+    Dim MoveCount As Integer = 0
 
     ''' <summary>
     ''' The getter returns the live list; edits through it are neither sorted nor repainted.

@@ -88,7 +88,7 @@ Public Class ctlColorPicker
     ' Updates the backbuffer
     Private Sub UpdateBackBuffer()
         ' A zero-sized Bitmap would throw, so the previous canvas is kept instead.
-        If Not [Width].Equals(0) And Not Height.Equals(0) Then
+        If Not Width.Equals(0) And Not Height.Equals(0) Then
             _canvas = New Bitmap(ClientSize.Width, ClientSize.Height)
             _graphicsBuffer = Graphics.FromImage(_canvas)
         End If
@@ -187,11 +187,11 @@ Public Class ctlColorPicker
         ' Draw to control dc
         e.Graphics.DrawImageUnscaled(_canvas, Point.Empty)
 
-        ' Draw the pickers arror
-        PaintArror(0, e.Graphics, MousePos)
-        PaintArror(1, e.Graphics, MousePos)
+        ' Draw the pickers arrow
+        PaintArrow(0, e.Graphics, MousePos)
+        PaintArrow(1, e.Graphics, MousePos)
     End Sub
-    Private Sub PaintArror(Type As Integer, g As Graphics, tX As Single)
+    Private Sub PaintArrow(Type As Integer, g As Graphics, tX As Single)
         ' These 5 px bands in the Control colour cover the top and bottom edges of the strip.
         Using br As New SolidBrush(Drawing.Color.FromKnownColor(KnownColor.Control))
             g.FillRectangle(br, 0, 0, Width, 5)

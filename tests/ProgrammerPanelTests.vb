@@ -169,7 +169,7 @@ Public Class ProgrammerColorPickerControlTests
         Assert.True(raised >= 1)
 
         Dim popup = Child(Of PopupColorPicker)(c, "PopupColorPicker1")
-        Dim chart = CType(GetType(PopupColorPicker).GetField("_p", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(popup), Control)
+        Dim chart = CType(GetType(PopupColorPicker).GetField("_Diagram", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(popup), Control)
         chart.Size = New Size(300, 200)
         raised = 0
         Move(chart, 20 + 93, 100, MouseButtons.None)
