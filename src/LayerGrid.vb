@@ -101,7 +101,6 @@ Public Class LayerGrid
             Dim i As Integer = e.RowIndex
             If i <= LayerDescriptions.Count - 1 Then
                 HighLightedIndex = i
-                Dim LD As TLayerDesc = LayerDescriptions(i)
                 If e.ColumnIndex = 0 Then
                     SelectedLayerIndex = i
                     If VisibleOnlySelected Then
@@ -175,7 +174,6 @@ Public Class LayerGrid
     End Sub
     Private Sub DGV1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles DGV1.CellPainting
         Dim BrushBack As New SolidBrush(e.CellStyle.BackColor)
-        Dim BrushFore As New SolidBrush(e.CellStyle.ForeColor)
         Dim BrushLine As New SolidBrush(DGV1.GridColor)
         Dim GridPen As New Pen(BrushLine)
         ' Highlight colour is the cell back colour lightened and tinted blue, clamped at 255. For
@@ -265,7 +263,6 @@ Public Class LayerGrid
         GridPen.Dispose()
         BrushLine.Dispose()
         BrushBack.Dispose()
-        BrushFore.Dispose()
         BrushHBack.Dispose()
     End Sub
 

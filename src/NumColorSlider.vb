@@ -14,8 +14,6 @@ Public Class NumColorSlider
     Private _Value As Byte = 0
 #End Region
 
-    Dim Lock As Boolean = False
-    Dim NumChanged As Boolean = False
     Dim DontChange As Boolean = False
 
     Private Sub ColorSlider1_OnValueChanged(ByVal NewValue As Byte) Handles ColorSlider1.OnValueChanged

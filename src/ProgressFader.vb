@@ -127,7 +127,6 @@ Imports System.Drawing.Drawing2D
             _RelativeChanging = Value
         End Set
     End Property
-    Dim memValue As Single = 0.0
     Sub New()
 
         Caption = ""
@@ -394,7 +393,6 @@ Imports System.Drawing.Drawing2D
 
 
     Private Sub ProgressFader_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        memValue = _Value
 
 
         ' When RelativeChangeLeftMouse is set, a left drag is always relative from the press
@@ -428,7 +426,6 @@ Imports System.Drawing.Drawing2D
 
     End Sub
     Dim LastX As Integer = 0
-    Dim MX As System.Int32 = 0
     Private Sub ProgressFader_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If Not _RelativeChangeLeftMouse Then
             If Not _RelativeChanging Or e.Button = System.Windows.Forms.MouseButtons.Left Then
