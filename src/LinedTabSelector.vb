@@ -211,14 +211,14 @@ Public Class LinedTabSelector
     End Sub
 
     ''' <summary>
-    ''' The line reaches 5 pixels past each side of the tab. Inside this method X2 is the parameter,
-    ''' hiding the field of the same name. An index outside Items leaves both outputs unchanged.
+    ''' The line reaches 5 pixels past each side of the tab. An index outside Items leaves both
+    ''' outputs unchanged.
     ''' </summary>
-    Private Sub GetIndicatorForIndexPosition(ByVal Index As Integer, ByRef X As Integer, ByRef X2 As Integer)
+    Private Sub GetIndicatorForIndexPosition(ByVal Index As Integer, ByRef LineStart As Integer, ByRef LineEnd As Integer)
         If Index >= 0 And Index < Items.Count Then
             Dim Item As LinedTabSelectorItem = Items(Index)
-            X = Item.ItemRect.X - 5
-            X2 = Item.ItemRect.X + Item.ItemRect.Width + 5
+            LineStart = Item.ItemRect.X - 5
+            LineEnd = Item.ItemRect.X + Item.ItemRect.Width + 5
         End If
     End Sub
 
