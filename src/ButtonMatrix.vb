@@ -135,8 +135,8 @@ Imports System.Drawing.Drawing2D
 
                 For CellXCount As Int32 = 0 To _NumCellX - 1
 
-                    Dim pxX As Single = CSng(CellXCount * _CellSize.Width)
-                    Dim pxY As Single = CSng(CellYCount * _CellSize.Height - VScrollBar1.Value)
+                    Dim pxX As Single = CellXCount * _CellSize.Width
+                    Dim pxY As Single = CellYCount * _CellSize.Height - VScrollBar1.Value
 
                     Dim Draw As Boolean = True
                     ' Cells wholly above or below the visible area are not drawn.

@@ -138,9 +138,9 @@ Imports System.Drawing.Drawing2D
     Private Sub PaintRuler(ByVal g As Graphics)
         Dim RulerHeight As Integer = 4
         Dim r As New RectangleF(0,
-                                (CDbl(DisplayRectangle.Height) / 2.0! - RulerHeight / 2.0!),
-                                CSng(DisplayRectangle.Width),
-                                CSng(RulerHeight))
+                                (DisplayRectangle.Height / 2.0! - RulerHeight / 2.0!),
+                                DisplayRectangle.Width,
+                                RulerHeight)
         Using br As New SolidBrush(SystemColors.ControlDarkDark)
             g.FillRectangle(br, r)
         End Using
@@ -177,7 +177,7 @@ Imports System.Drawing.Drawing2D
         Dim ox As Single
         ox = CSng(Knob_Width / 2 + dw * _Value)
         Dim oy As Single
-        oy = CSng(CDbl(DisplayRectangle.Height) / 2.0!)
+        oy = DisplayRectangle.Height / 2.0!
         Return New Rectangle(CInt(ox - _Knob_Width / 2.0!),
                              CInt(oy - Knob_Height / 2.0!),
                              _Knob_Width,
