@@ -295,8 +295,8 @@ Public Class LightShutterFrameControl
         Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
             MyBase.OnMouseMove(e)
             ' With no button held, this picks the first blade whose grab point is within 5 pixels
-            ' on each axis and keeps it in GrabbedFrame. A drag then stays on that blade even when the
-            ' pointer leaves its grab point, and pressing away from every grab point drags
+            ' on each axis and keeps it in GrabbedFrame. A drag then stays on that blade even when
+            ' the pointer leaves its grab point, and pressing away from every grab point drags
             ' nothing.
             If e.Button = System.Windows.Forms.MouseButtons.None Then
                 GrabbedFrame = Nothing

@@ -368,8 +368,8 @@ Public Class ProgrammerBaseControl
             ' The last button needs no space kept for More, since no button can overflow after it.
             If i = Buttons.Count - 1 Then MoreSpace = 0
 
-            ' The fit test measures the button's width as it is set further down. MoreSpace keeps 50 px
-            ' free for a More button behind this one.
+            ' The fit test measures the button's width as it is set further down. MoreSpace keeps 50
+            ' px free for a More button behind this one.
             If (X + TextRenderer.MeasureText(btn.Text, Me.ButtonFont).Width + 10 + If(btn.DropDown, Me.DropDownIconSize, 0) + MoreSpace) > Me.FooterRect.Right Then
                 Me.MoreButton = New TProgrammerFaderButton("More")
                 Me.MoreButton.DropDown = True
@@ -509,7 +509,8 @@ Public Class ProgrammerBaseControl
                 Me.OnButtonWasClicked(MouseOverButton, New EventArgs())
             End If
         End If
-        ' AnyWasDown records whether anything was pressed, so a single repaint clears all pressed looks.
+        ' AnyWasDown records whether anything was pressed, so a single repaint clears all pressed
+        ' looks.
         For Each B As TProgrammerFaderButton In Me.Buttons
             If B.Down Then AnyWasDown = True
             B.Down = False
